@@ -51,8 +51,8 @@ public static class MathFunctions
 
     public static double Asind(double number)
     {
-        // The argument is treated as degrees and converted before taking the arcsine.
-        return Math.Asin(Radians(number));
+        // The arcsine is returned in degrees.
+        return Degrees(Math.Asin(number));
     }
 
     public static double Tan(double angle)
@@ -67,9 +67,8 @@ public static class MathFunctions
 
     public static double Tand(double angle)
     {
-        // The cast truncates, so 90.7 also takes the infinite branch; negative and over-360 angles
-        // use the default.
-        switch ((int)angle)
+        // Only the exact angles take these branches; negative and over-360 angles use the default.
+        switch (angle)
         {
             case 90:
                 return double.PositiveInfinity;
@@ -97,7 +96,7 @@ public static class MathFunctions
 
     public static double Atand(double number)
     {
-        return Math.Atan(Radians(number));
+        return Degrees(Math.Atan(number));
     }
 
     /// <summary>
@@ -120,8 +119,8 @@ public static class MathFunctions
 
     public static double Cosd(double angle)
     {
-        // Truncated cases return exact values where radian conversion leaves small residues.
-        switch((int)angle)
+        // Exact angles return exact values where radian conversion leaves small residues.
+        switch(angle)
         {
             case 60:
                 return 0.5;
@@ -146,7 +145,7 @@ public static class MathFunctions
 
     public static double Acosd(double number)
     {
-        return Math.Acos(Radians(number));
+        return Degrees(Math.Acos(number));
     }
 
     public static double Min(double v1, double v2)
@@ -595,8 +594,8 @@ public static class MathFunctions
     public static double Trunc(double value, double digits)
     {
         double decimals = digits < 0 ? 0 : digits > 15 ? 15 : digits;
-        // Digits are clamped to 0..15 because Math.Round rejects more than 15 decimals.
-        return Math.Round(value, (int)decimals);
+        // Digits are clamped to 0..15; the rest is cut off toward zero.
+        return RoundDown(value, decimals);
     }
 
     public static double RandBetween(double bottom, double top)

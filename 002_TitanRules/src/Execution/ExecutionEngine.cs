@@ -467,8 +467,8 @@ namespace Titan.Rules.Execution
 			}
 			string cur = string.Empty;
 			while (names.Count > 0) {
-				// Names are joined with no separator.
-				cur += names.Pop();
+				// Names are joined with '!', as in a rule.
+				cur += (cur.Length == 0 ? string.Empty : "!") + names.Pop();
 			}
 			return cur;
 		}

@@ -1,5 +1,3 @@
-using Titan.Rules.Utility;
-
 namespace Titan.Rules.Execution
 {
 	/// <summary>

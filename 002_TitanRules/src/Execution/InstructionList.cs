@@ -256,8 +256,9 @@ namespace Titan.Rules.Execution {
 			// References
 			} else if ( expressionNode is ObjectModel.Reference ) {
 				var node = expressionNode as ObjectModel.Reference;
-				// Global references resolve from the root; others resolve from the owner's parent.
-				var actual = owner.Parent.Engine.ResolveReference( owner , node.IsGlobal ? owner.Parent.Root : owner.Parent , node.Path );
+				// Global references resolve from the root (the owner's parent when that is the root);
+				// others resolve from the owner's parent.
+				var actual = owner.Parent.Engine.ResolveReference( owner , node.IsGlobal ? ( owner.Parent.Root ?? owner.Parent ) : owner.Parent , node.Path );
 				// References inside an If arm or the second operand of AndAlso/OrElse are marked
 				// conditional, because they may never be evaluated.
 				actual.SetConditional( isConditionalBranch );

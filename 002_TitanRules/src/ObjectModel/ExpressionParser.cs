@@ -832,7 +832,7 @@ namespace Titan.Rules.ObjectModel
                         }
                         else
                         {
-                            // ANDALSO takes exactly two arguments. Any other count ends with Fail.
+                            // ANDALSO takes exactly two arguments. Any other count is a syntax error.
                             if (lvl5_andAlso_argumentsTmp.Length == 2)
                             {
                                 lvl5_andAlso.Condition1 = lvl5_andAlso_argumentsTmp[0];
@@ -840,6 +840,7 @@ namespace Titan.Rules.ObjectModel
                             }
                             else
                             {
+                                parseContext.Errors.Add(new ExpressionError(ExpressionErrorType.SyntaxError, lvl5_andAlso.StartIndex, lvl5_andAlso.EndIndex));
                                 return ParseResultOuter.Fail;
                             }
 
@@ -874,7 +875,7 @@ namespace Titan.Rules.ObjectModel
                         }
                         else
                         {
-                            // ORELSE takes exactly two arguments. Any other count ends with Fail.
+                            // ORELSE takes exactly two arguments. Any other count is a syntax error.
                             if (lvl5_orElse_argumentsTmp.Length == 2)
                             {
                                 lvl5_orElse.Condition1 = lvl5_orElse_argumentsTmp[0];
@@ -882,6 +883,7 @@ namespace Titan.Rules.ObjectModel
                             }
                             else
                             {
+                                parseContext.Errors.Add(new ExpressionError(ExpressionErrorType.SyntaxError, lvl5_orElse.StartIndex, lvl5_orElse.EndIndex));
                                 return ParseResultOuter.Fail;
                             }
 
@@ -923,6 +925,7 @@ namespace Titan.Rules.ObjectModel
                             }
                             else
                             {
+                                parseContext.Errors.Add(new ExpressionError(ExpressionErrorType.SyntaxError, lvl5_funNumber.StartIndex, lvl5_funNumber.EndIndex));
                                 return ParseResultOuter.Fail;
                             }
 
@@ -964,6 +967,7 @@ namespace Titan.Rules.ObjectModel
                             }
                             else
                             {
+                                parseContext.Errors.Add(new ExpressionError(ExpressionErrorType.SyntaxError, lvl5_funValue.StartIndex, lvl5_funValue.EndIndex));
                                 return ParseResultOuter.Fail;
                             }
 
@@ -1005,6 +1009,7 @@ namespace Titan.Rules.ObjectModel
                             }
                             else
                             {
+                                parseContext.Errors.Add(new ExpressionError(ExpressionErrorType.SyntaxError, lvl5_funString.StartIndex, lvl5_funString.EndIndex));
                                 return ParseResultOuter.Fail;
                             }
 
@@ -1046,6 +1051,7 @@ namespace Titan.Rules.ObjectModel
                             }
                             else
                             {
+                                parseContext.Errors.Add(new ExpressionError(ExpressionErrorType.SyntaxError, lvl5_funBoolean.StartIndex, lvl5_funBoolean.EndIndex));
                                 return ParseResultOuter.Fail;
                             }
 
@@ -1087,6 +1093,7 @@ namespace Titan.Rules.ObjectModel
                             }
                             else
                             {
+                                parseContext.Errors.Add(new ExpressionError(ExpressionErrorType.SyntaxError, lvl5_funDateTime.StartIndex, lvl5_funDateTime.EndIndex));
                                 return ParseResultOuter.Fail;
                             }
 
@@ -1128,6 +1135,7 @@ namespace Titan.Rules.ObjectModel
                             }
                             else
                             {
+                                parseContext.Errors.Add(new ExpressionError(ExpressionErrorType.SyntaxError, lvl5_funIsError.StartIndex, lvl5_funIsError.EndIndex));
                                 return ParseResultOuter.Fail;
                             }
 

@@ -51,8 +51,8 @@ namespace Titan.Rules.ObjectModel
         }
 
         /// <summary>
-        /// Builds the text form: a leading '!' when global, then the path parts joined with no
-        /// separator, then ':' and the extender.
+        /// Builds the text form: a leading '!' when global, then the path parts joined with '!',
+        /// then ':' and the extender.
         /// </summary>
         internal override string ToStringImpl(System.Globalization.CultureInfo ci)
         {
@@ -65,10 +65,7 @@ namespace Titan.Rules.ObjectModel
 
             if (mPath != null)
             {
-                foreach (string part in mPath)
-                {
-                    result += part;
-                }
+                result += String.Join("!", mPath);
 
                 // The extender is written only when a path exists, so an extender on a reference
                 // with a null path is dropped.
