@@ -1219,7 +1219,7 @@ Partial Friend Class CapturePage
 
             Dim ConfirmationResult As DialogResult = GlobalizationHelper.Show(Strings.XpressWizard_captureLogic_Model_Deletion_Description, "QuadeFenXpress", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Asterisk)
             ' Unchecking it and deleting it
-            If ConfirmationResult <> Windows.Forms.DialogResult.Yes Then
+            If ConfirmationResult <> System.Windows.Forms.DialogResult.Yes Then
                 ' User is not sure, cancel the check operation...
                 e.Cancel = True
                 Exit Sub
@@ -1585,6 +1585,46 @@ ExitChecks:
 #End Region
 
 #Region "Dimensions and Features Pane"
+    ''' <summary>
+    ''' Shows the last item selected in the model in the pane: a feature, the feature of a face, or
+    ''' a dimension under its address in this model. Any other selection, or none, clears the
+    ''' pane's current item. Selections made by this page itself are ignored.
+    ''' </summary>
+    Private Sub UpdateFeaturesAndDimensions()
+        If mIsSelectionSuppressed Then
+            Exit Sub
+        End If
+
+        Dim SelectedItems() As SelectedSolidWorksObject = SolidWorksHelper.GetSelectedItems(mSWSelectionManager, AddressOf GetFeatureByName)
+        Dim SelectedObject As Object = Nothing
+        If SelectedItems.Length > 0 Then
+            SelectedObject = SelectedItems(SelectedItems.Length - 1).Object
+        End If
+
+        If TypeOf SelectedObject Is Feature Then
+            DimsAndFeatsPane.SetCurrent(DirectCast(SelectedObject, Feature))
+        ElseIf TypeOf SelectedObject Is Face Then
+            Dim FaceFeature As Feature = DirectCast(SelectedObject, Face).IGetFeature()
+            DimsAndFeatsPane.SetCurrent(FaceFeature)
+            Marshal.ReleaseComObject(FaceFeature)
+        ElseIf TypeOf SelectedObject Is DisplayDimension Then
+            Dim SWDimension As Dimension = DirectCast(SelectedObject, DisplayDimension).GetDimension2(0)
+            DimsAndFeatsPane.SetCurrent(SWDimension, SolidWorksHelper.RemoveComponentFromDimensionAddress(SWDimension.FullName, mSWModel.GetPathName()))
+            Marshal.ReleaseComObject(SWDimension)
+        Else
+            DimsAndFeatsPane.ClearCurrent(False)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Looks a feature up in the active document without selecting it; Nothing if not found.
+    ''' </summary>
+    Private Function GetFeatureByName(ByVal featureName As String) As Feature
+        Dim SWFeature As Feature = Nothing
+        DimsAndFeatsPane_RequestSolidWorksFeature(featureName, False, SWFeature)
+        Return SWFeature
+    End Function
+
     Private Sub DimsAndFeatsPane_RequestSolidWorksDimension(ByVal dimensionAddress As String, ByVal setSelection As Boolean, ByRef dimension As Dimension) Handles DimsAndFeatsPane.RequestSolidWorksDimension
         Try
             dimension = mSWModel.IParameter(dimensionAddress)
@@ -1738,7 +1778,7 @@ ExitChecks:
 
 
             Dim result As DialogResult = MessageBox.Show(String.Format(Strings.ctlCaptureModel_RemoveDimensionMessage, WhichDimension.PrettyName, WhichDimension.ParameterName), Strings.ctlCaptureModel_RemoveDimensionTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-            If result <> Windows.Forms.DialogResult.Yes Then
+            If result <> System.Windows.Forms.DialogResult.Yes Then
                 Exit Sub
             End If
 
@@ -1766,7 +1806,7 @@ ExitChecks:
 
 
             Dim result As DialogResult = MessageBox.Show(String.Format(Strings.ctlCaptureModel_RemoveFeatureMessage, WhichFeature.PrettyName, WhichFeature.ParameterName), Strings.ctlCaptureModel_RemoveFeatureTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-            If result <> Windows.Forms.DialogResult.Yes Then
+            If result <> System.Windows.Forms.DialogResult.Yes Then
                 Exit Sub
             End If
 
@@ -2085,7 +2125,7 @@ ExitChecks:
         CapturedAssyStructPane.IRequiresTaskPane_Initialize(taskPane)
     End Sub
 
-    Public ReadOnly Property IsValid() As Boolean
+    Public ReadOnly Property IsValid() As Boolean Implements IWizardStep(Of CapturePage).IsValid
         Get
             Return True
         End Get

@@ -148,10 +148,10 @@ Partial Class CapturePageCapturedAssyStruct
     Friend WithEvents CaptureChildrenToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ComponentContextMenu As ContextMenuStrip
     Friend WithEvents CollapseAllToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents LayoutPanel As Windows.Forms.TableLayoutPanel
-    Friend WithEvents NoCompsLink As Windows.Forms.LinkLabel
-    Friend WithEvents MissingCompsLink As Windows.Forms.LinkLabel
-    Friend WithEvents CapturedOnlyCheck As Windows.Forms.CheckBox
+    Friend WithEvents LayoutPanel As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents NoCompsLink As System.Windows.Forms.LinkLabel
+    Friend WithEvents MissingCompsLink As System.Windows.Forms.LinkLabel
+    Friend WithEvents CapturedOnlyCheck As System.Windows.Forms.CheckBox
     Friend WithEvents FilterText As FilterTextBox
     Friend WithEvents ComponentTree As TheTreeViewThatWorks
 End Class

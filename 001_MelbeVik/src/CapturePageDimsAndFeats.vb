@@ -72,7 +72,7 @@ Public Class CapturePageDimsAndFeats
     End Sub
 
     Private Sub FeaturesAndDimensionsTree_MouseUp(sender As Object, e As MouseEventArgs) Handles FeaturesAndDimensionsTree.MouseUp
-        If e.Button = Windows.Forms.MouseButtons.Right Then
+        If e.Button = System.Windows.Forms.MouseButtons.Right Then
             Dim node As TreeNode = FeaturesAndDimensionsTree.GetNodeAt(e.Location)
             ' The node under the cursor is selected first because the remove handlers act on
             ' SelectedNode. Right-clicking empty space clears the selection and shows no menu.

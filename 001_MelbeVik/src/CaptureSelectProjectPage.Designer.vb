@@ -55,7 +55,7 @@ Partial Class CaptureSelectProjectPage
         Me.tvwModelList.Name = "tvwModelList"
         Me.tvwModelList.PathSeperator = Global.Microsoft.VisualBasic.ChrW(92)
         Me.tvwModelList.PopulateOnDemand = False
-        Me.tvwModelList.RuleSelection = Global.Titan.Rules.OutputRuleType.RuleType.All
+        Me.tvwModelList.RuleSelection = Global.MelbeVik.OutputRuleType.RuleType.All
         Me.tvwModelList.ShowExistingFiles = True
         Me.tvwModelList.ShowMissingFiles = True
         Me.tvwModelList.ShowPlusMinus = True

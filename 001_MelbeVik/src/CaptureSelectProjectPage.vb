@@ -159,7 +159,7 @@ Friend Class CaptureSelectProjectPage
         End Get
     End Property
 
-    Public ReadOnly Property IsValid() As Boolean
+    Public ReadOnly Property IsValid() As Boolean Implements IWizardStep(Of CaptureSelectProjectPage).IsValid
         Get
             ' This step is always valid.
             Return True

@@ -601,7 +601,7 @@ Friend Class FormAddInputPage
     ''' <summary>
     ''' Reading this also updates the Create button's enabled state.
     ''' </summary>
-    Public ReadOnly Property IsValid() As Boolean
+    Public ReadOnly Property IsValid() As Boolean Implements IWizardStep(Of FormAddInputPage).IsValid
         Get
             Dim hasError = FormHasErrors()
             btnCreate.Enabled = Not hasError

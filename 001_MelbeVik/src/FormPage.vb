@@ -75,7 +75,7 @@ Partial Friend Class FormPage
     ''' Return whether the FormPage's list holds at least one input
     ''' </summary>
     ''' <returns>Boolean</returns>
-    Public ReadOnly Property IsValid() As Boolean
+    Public ReadOnly Property IsValid() As Boolean Implements IWizardStep(Of FormPage).IsValid
         Get
             ' This is True only when the list holds at least one input.
             Return ItemCount > 0

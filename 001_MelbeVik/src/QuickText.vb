@@ -14,12 +14,12 @@ Public Class QuickText
     End Property
 
     Private Sub btnFinish_Click(sender As Object, e As EventArgs) Handles btnFinish.Click
-        DialogResult = Windows.Forms.DialogResult.OK
+        DialogResult = System.Windows.Forms.DialogResult.OK
         Close()
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
-        DialogResult = Windows.Forms.DialogResult.Cancel
+        DialogResult = System.Windows.Forms.DialogResult.Cancel
         Close()
     End Sub
 

@@ -67,7 +67,7 @@ Friend Class ReportPage
 
 #Region "ICanCompleteProcess"
 
-    Public ReadOnly Property IsValid() As Boolean
+    Public ReadOnly Property IsValid() As Boolean Implements IWizardStep(Of ReportPage).IsValid
         Get
             Return mReport IsNot Nothing AndAlso mReport.FinalNode IsNot Nothing
         End Get

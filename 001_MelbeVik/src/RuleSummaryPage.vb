@@ -388,7 +388,7 @@ Friend Class RuleSummaryPage
         Me.btnEdit.Enabled = IsAnythingChecked()
     End Sub
 
-    Public ReadOnly Property IsValid() As Boolean
+    Public ReadOnly Property IsValid() As Boolean Implements IWizardStep(Of RuleSummaryPage).IsValid
         Get
             ' Counts as valid with nothing ticked if no rule is incomplete. The next-step handler
             ' below still requires a ticked box.

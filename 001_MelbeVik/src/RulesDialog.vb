@@ -278,7 +278,7 @@ Public Class RulesDialog
         frmQuick.QText = String.Join(vbCrLf, Settings.CurrentInstance.General.QuickText)
         Dim res As System.Windows.Forms.DialogResult
         res = frmQuick.ShowDialog
-        If res = Windows.Forms.DialogResult.OK Then
+        If res = System.Windows.Forms.DialogResult.OK Then
             Settings.CurrentInstance.General.QuickText = frmQuick.QText.Split(vbCr)
             PopulateQuickText()
         End If
@@ -392,7 +392,7 @@ Public Class RulesDialog
     ''' through a button carrying a DialogResult.
     ''' </summary>
     Private Sub AcceptAndClose()
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 

@@ -198,7 +198,7 @@ Partial Class RulesPage
         mTaskPane.UpdateRuleState()
     End Sub
 
-    ReadOnly Property IsValid As Boolean
+    ReadOnly Property IsValid As Boolean Implements IWizardStep(Of RulesPage).IsValid
         Get
             ' The page is valid only while no rule is missing.
             Return Not tvwCapture.HasMissingRules

@@ -22,7 +22,7 @@ Friend Class RunPage
         Me.mController = controller
     End Sub
 
-    Public ReadOnly Property IsValid() As Boolean
+    Public ReadOnly Property IsValid() As Boolean Implements IWizardStep(Of RunPage).IsValid
         Get
             Return Not Me.FormRunnerRunning.HasErrors
         End Get

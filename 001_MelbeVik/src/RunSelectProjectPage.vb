@@ -97,7 +97,7 @@ Friend Class RunSelectProjectPage
         End If
     End Sub
 
-    Public ReadOnly Property IsValid() As Boolean
+    Public ReadOnly Property IsValid() As Boolean Implements IWizardStep(Of RunSelectProjectPage).IsValid
         Get
             Return Me.lsvModelList.SelectedIndices.Count > 0
         End Get

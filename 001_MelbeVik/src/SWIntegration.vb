@@ -345,8 +345,8 @@ Public Class SWIntegration
 
     Private Function ConnectEngine() As Engine
         ' IntPtr.Size is 8 only in a 64-bit process. There the engine runs in a helper process; a
-        ' 32-bit process creates it in-process.
-        If IntPtr.Size = 8 Then
+        ' 32-bit process, and Mono, whose processes can't wait for the helper's input idle, create it in-process.
+        If IntPtr.Size = 8 AndAlso Type.GetType("Mono.Runtime") Is Nothing Then
             Return ConnectEngine64()
         Else
             Return ConnectEngine32()

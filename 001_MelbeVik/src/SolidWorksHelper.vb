@@ -136,9 +136,9 @@ Public Class SolidWorksHelper
     Dim dimensionNameLength As Integer = dimensionName.LastIndexOf("."c)
     If dimensionNameLength < 0 Then Return dimensionName
 
-    Dim modelFileNameStartIndex As Integer = fileName.LastIndexOf("\"c) + 1
+    Dim modelFileNameStartIndex As Integer = fileName.LastIndexOfAny({"\"c, "/"c}) + 1
     Dim modelFileExtensionIndex As Integer = fileName.LastIndexOf("."c)
-    ' A file name without a dot counts everything after the last backslash.
+    ' A file name without a dot counts everything after the last slash or backslash.
     Dim modelFileName As Integer = (If(modelFileExtensionIndex >= 0, modelFileExtensionIndex, fileName.Length)) - modelFileNameStartIndex
     Dim nameLength As Integer = dimensionNameLength - (modelFileName + 1)
 

@@ -711,6 +711,75 @@ Partial Public Class SolidWorksModel
     End Function
 
     ''' <summary>
+    ''' Deletes each listed feature, its sub-features first: they are selected together and
+    ''' removed with one DeleteSelection, then the feature itself is. Returns False when a
+    ''' deletion fails. A name that is not found throws, which ends the run and returns False.
+    ''' </summary>
+    Private Function DeleteSubFeatures(ByVal DeletionFeatures As PartInformation.DriveFeatureCollection, ByRef MyReport As Reporting.XMLProcessReportWriter) As Boolean
+
+        Dim swFeat As Feature
+        Dim swSubFeat As Feature
+        Dim AllDeleted As Boolean = True
+
+        Try
+
+            MyModelDoc.ClearSelection2(True)
+
+            For Each DriveFeature As PartInformation.DriveFeature In DeletionFeatures
+
+                If DriveFeature.ParameterName <> "" Then
+
+                    swFeat = GetFeature(DriveFeature.ParameterName)
+                    swSubFeat = swFeat.IGetFirstSubFeature()
+                    If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Strings.Reporting_Feature_found_for_deletion, DriveFeature.ParameterName), True)
+
+                    If Not swSubFeat Is Nothing Then
+
+                        Do While Not swSubFeat Is Nothing
+                            If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Strings.Reporting_Subfeature_found_for_deletion, swSubFeat.Name), True)
+                            swSubFeat.Select2(True, 0)
+                            swSubFeat = swSubFeat.IGetNextSubFeature()
+                        Loop
+
+                        If MyModelDoc.DeleteSelection(False) = True Then
+                            If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(Strings.Reporting_subfeature_deletion_successful, True)
+                        Else
+                            If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(Strings.Reporting_subfeature_deletion_failed, False)
+                            AllDeleted = False
+                        End If
+
+                        MyModelDoc.ClearSelection2(True)
+
+                    End If
+
+                    If swFeat.Select2(False, 0) = True AndAlso MyModelDoc.DeleteSelection(False) = True Then
+                        If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(Strings.Reporting_Feature_deletion_successful, True)
+                    Else
+                        If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(Strings.Reporting_Feature_deletion_failed, False)
+                        AllDeleted = False
+                    End If
+
+                    MyModelDoc.ClearSelection2(True)
+
+                End If
+
+            Next
+
+        Catch ex As Exception
+
+            If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Strings.Reporting_An_Error_occurred_in_the_deletion_of_features, ex.Message), False)
+            AllDeleted = False
+
+        End Try
+
+        swFeat = Nothing
+        swSubFeat = Nothing
+
+        Return AllDeleted
+
+    End Function
+
+    ''' <summary>
     ''' Every document type other than assembly is looked up through swPart.
     ''' </summary>
     Public Function GetFeature(ByVal SelStr As String) As Feature

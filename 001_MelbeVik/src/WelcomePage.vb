@@ -18,7 +18,7 @@ Friend Class WelcomePage
     End Sub
 
 
-    Public ReadOnly Property IsValid As Boolean
+    Public ReadOnly Property IsValid As Boolean Implements IWizardStep(Of WelcomePage).IsValid
         Get
             'Always valid
             Return True

@@ -23,4 +23,6 @@ Friend Interface IWizardStep(Of TStep As {New, IWizardStep(Of TStep), Control})
 
   Sub Initialize(ByVal controller As WizardStepController(Of TStep))
 
+  ReadOnly Property IsValid() As Boolean
+
 End Interface

@@ -112,7 +112,7 @@ Friend Class WizardStepGroup
     ''' Steps keep the order they are added in, which MoveNext and MovePrevious follow. No
     ''' control is created here.
     ''' </summary>
-    Public Function AddStep(Of TStep As {Control, New, IWizardStep(Of TStep)})(ByVal title As String, ByVal description As String, ByVal topicId As HelpTopicId) As WizardStep(Of TStep)
+    Public Function AddStep(Of TStep As {Control, New, IWizardStep(Of TStep)})(ByVal title As String, ByVal description As String, Optional ByVal topicId As HelpTopicId = HelpTopicId.IDD_QUADEFEN_OVERVIEW) As WizardStep(Of TStep)
 
         Dim [step] As New WizardStep(Of TStep)(Me, title, description, topicId)
         mSteps.Add([step])

@@ -7,10 +7,10 @@ Imports System.Data
 Public Class XpressOutputs
     Inherits MarshalByRefObject
 
-    Private mgroup As Titan.Rules.Group
+    Private mgroup As Group
     Private MyAssemblyName As String
 
-    Public Sub New(ByVal group As Titan.Rules.Group, ByVal projectName As String)
+    Public Sub New(ByVal group As Group, ByVal projectName As String)
         mgroup = group
         MyAssemblyName = projectName
     End Sub
