@@ -310,7 +310,7 @@ Public Class XpressInputs
 
         Dim OrderNo As Integer
 
-        Dim MaxOrder As Integer = mGroup.DbGetMax("XpressInputData", "Order", "[AssemblyName] = '" & Helpers.Data.DatabaseUtil.SqlSafe(mProjectName) & "'")
+        Dim MaxOrder As Integer = mGroup.DbGetMax("XpressInputData", "[Order]", "[AssemblyName] = '" & Helpers.Data.DatabaseUtil.SqlSafe(mProjectName) & "'")
 
         Dim Query As String
         Query = String.Format("SELECT [Order] FROM [XpressInputData] WHERE [AssemblyName] = '{0}' AND [InputName] = '{1}'",
