@@ -160,7 +160,7 @@ Partial Class CapturePageDrawAndConfig
         '
         resources.ApplyResources(Me.TableLayoutPanel3, "TableLayoutPanel3")
         Me.TableLayoutPanel3.Controls.Add(Me.lblConfigDrivenNo, 1, 2)
-        Me.TableLayoutPanel3.Controls.Add(Me.lblConfigDrivenYes, 0, 3)
+        Me.TableLayoutPanel3.Controls.Add(Me.lblConfigDrivenYes, 1, 3)
         Me.TableLayoutPanel3.Controls.Add(Me.SectionHeader1, 0, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.Label1, 0, 1)
         Me.TableLayoutPanel3.Controls.Add(Me.optConfigDrivenNo, 0, 2)
