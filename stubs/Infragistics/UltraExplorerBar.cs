@@ -108,6 +108,12 @@ namespace Infragistics.Win.UltraWinExplorerBar
             return appearance;
         }
 
+        protected override void OnHandleCreated(EventArgs e)
+        {
+            base.OnHandleCreated(e);
+            PerformLayout();
+        }
+
         protected override void OnLayout(LayoutEventArgs levent)
         {
             base.OnLayout(levent);
