@@ -489,6 +489,12 @@ namespace SolidWorks.Interop.sldworks
             return true;
         }
 
+        // For a host program: the names of this document's dimensions ("D1@Sketch1").
+        public string[] GetDimensionNames()
+        {
+            return Dimensions.Select(d => d.Name).ToArray();
+        }
+
         private ComponentClass FindComponent(string name)
         {
             return ComponentClass.ChildrenOf(this).FirstOrDefault(c => string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase));

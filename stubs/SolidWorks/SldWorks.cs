@@ -1,7 +1,8 @@
 // Stand-in for the CAD host's application API (SolidWorks.Interop.sldworks.SldWorksClass): it keeps
 // the open documents (ModelDoc.cs), the active one and the add-in's menu items, raises the
-// application events, shows a task pane in a window and writes messages and help calls to the
-// console. A host program drives it through the public members marked "For a host program".
+// application events, shows a task pane (in a host program's control or a window of its own) and
+// writes messages and help calls to the console. A host program drives it through the public
+// members marked "For a host program".
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -141,7 +142,7 @@ namespace SolidWorks.Interop.sldworks
 
         public TaskpaneView CreateTaskpaneView3(object Bitmap, string ToolTip)
         {
-            TaskpaneViewClass view = new TaskpaneViewClass(ToolTip);
+            TaskpaneViewClass view = new TaskpaneViewClass(ToolTip, TaskpaneHost);
             TaskpaneViews.Add(view);
             return view;
         }
@@ -188,6 +189,15 @@ namespace SolidWorks.Interop.sldworks
 
         // For a host program: the task panes the add-in created, each with its window and control.
         public readonly List<TaskpaneViewClass> TaskpaneViews = new List<TaskpaneViewClass>();
+
+        // For a host program: the control task panes show in; without one each shows in a window of its own.
+        public Control TaskpaneHost;
+
+        // For a host program: the open documents, the active one last.
+        public ModelDoc2[] GetDocuments()
+        {
+            return docs.ToArray();
+        }
 
         // For a host program: a new, unsaved document ("File, New") of a swDocumentTypes_e type.
         public ModelDoc2 NewDocument(int docType)
@@ -236,15 +246,17 @@ namespace SolidWorks.Interop.sldworks
         }
     }
 
-    // Shows the control behind the handle it is given in a window of its own; closing the window
-    // only hides it, as a host pane can't be closed.
+    // Shows the control behind the handle it is given in the host control, or else in a window of
+    // its own; closing the window only hides it, as a host pane can't be closed.
     public class TaskpaneViewClass : TaskpaneView
     {
         public readonly Form Window = new Form();
         public Control Control { get; private set; }
+        private readonly Control host;
 
-        public TaskpaneViewClass(string toolTip)
+        public TaskpaneViewClass(string toolTip, Control host = null)
         {
+            this.host = host;
             Window.Text = toolTip;
             Window.FormClosing += (s, e) => { if (e.CloseReason == CloseReason.UserClosing) { e.Cancel = true; Window.Hide(); } };
         }
@@ -254,8 +266,8 @@ namespace SolidWorks.Interop.sldworks
             Control = Control.FromHandle(new IntPtr(HWnd));
             if (Control == null) return false;
             Control.Dock = DockStyle.Fill;
-            Window.Controls.Add(Control);
-            Window.Show();
+            (host ?? Window).Controls.Add(Control);
+            if (host == null) Window.Show();
             return true;
         }
 
@@ -266,7 +278,7 @@ namespace SolidWorks.Interop.sldworks
 
         public bool DeleteView()
         {
-            if (Control != null) Window.Controls.Remove(Control);
+            if (Control != null) (host ?? Window).Controls.Remove(Control);
             Window.Dispose();
             return true;
         }
