@@ -207,6 +207,7 @@ Friend Class CaptureSelectProjectPage
         If mTaskPane.OpenModelInSolidWorks(mCurrentProjectFileName) Then
             mTaskPane.ProjectModel = mCurrentProject
             mTaskPane.UpdateActiveModel(False) 'BOTBUG-1462 - broke up mTaskpane.UpdateActiveModel(True) into this mTaskPane.UpdateActiveModel(False) and PopulateModelList(mCurrentProjectFileName)
+            mEngine.Group.PartInfo.RefreshDrivePartData()
             ' Passing the file path marks a model as open when the list is rebuilt.
             Me.PopulateModelList(mCurrentProjectFileName) 'BOTBUG-1462 - broke up mTaskpane.UpdateActiveModel(True) into mTaskpane.UpdateActiveModel(False) and this PopulateModelList(mCurrentProjectFileName)
             mTaskPane.Wizard.MoveNext()
@@ -277,6 +278,7 @@ Friend Class CaptureSelectProjectPage
                         mCurrentProject = Path.GetFileNameWithoutExtension(OpenModelDialog.FileName)
                         mCurrentProjectFileName = OpenModelDialog.FileName
                         If mTaskPane.OpenModelInSolidWorks(OpenModelDialog.FileName) Then
+                            mTaskPane.ProjectModel = mCurrentProject
                             mTaskPane.Wizard.MoveNext()
                         End If
                     End If

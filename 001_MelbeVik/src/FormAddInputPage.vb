@@ -110,7 +110,7 @@ Friend Class FormAddInputPage
         txtItemIncrement.Text = XpressControl.Increment.ToString
         ' Stored list entries are "|"-separated. They show one per line for editing and are joined
         ' back on save.
-        txtItemOptions.Text = XpressControl.ListData.Replace("|", vbCrLf)
+        txtItemOptions.Text = XpressControl.ListData.Replace("|", Environment.NewLine)
     End Sub
 
     Public Property FirstControl() As Boolean

@@ -239,6 +239,7 @@ Partial Public Class SWTaskPane
         Me.mModelGeneration = New SolidWorksGeneration(mSolidWorks)
 
         UpdateActiveModel()
+        UpdateCommandStates()
     End Sub
 
     ''' <summary>
@@ -1244,8 +1245,10 @@ Partial Public Class SWTaskPane
             ' Note:  Posting to the message queue can cause strange behavior
             '        if there are dialogs on the stack, pending paint calls,
             '        or even resize calls; however, it is the best of the least.
+            ' The base call sits in a lambda: Mono invokes a delegate made from
+            ' AddressOf MyBase.OnResize virtually, which would post this again.
             Me.BeginInvoke( _
-                New Action(Of EventArgs)(AddressOf MyBase.OnResize), _
+                New Action(Of EventArgs)(Sub(args) MyBase.OnResize(args)), _
                 eventargs)
         Else
             MyBase.OnResize(eventargs)

@@ -652,7 +652,7 @@ Partial Public Class SolidWorksModel
 
                             ItemIndex = ItemIndex + 1
                         Else
-                            If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Strings.Reporting_Feature_already_suppressed, DriveFeature.ParameterName), True)
+                            If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Strings.Reporting_Feature_already_unsuppressed, DriveFeature.ParameterName), True)
                         End If
 
                     Catch ex As Exception

@@ -150,7 +150,8 @@ Friend Class WelcomePage
                 End Try
             End If
             ' The path is saved to settings and the wizard moves on only when opening or creating
-            ' succeeded. On any failure a message has been shown and the page stays as it was.
+            ' succeeded. On any failure a message has been shown, and the engine has already closed
+            ' the database that was open, so the pane drops its project and shows no database.
             If DatabaseCreatedOrOpened Then
                 'Set in settings
                 Settings.CurrentInstance.General.LastDatabase = AddinModelName
@@ -167,6 +168,10 @@ Friend Class WelcomePage
                 'We now need to set the wizard.
                 mTaskPane.PopulateWelcome()
                 mTaskPane.Wizard.MoveNext()
+            Else
+                mTaskPane.PopulateWelcome()
+                mTaskPane.UpdateCommandStates()
+                mTaskPane.CloseProjectState(False)
             End If
         End If
     End Sub

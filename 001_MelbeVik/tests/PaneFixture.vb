@@ -1,3 +1,6 @@
+' The add-in keeps process-wide state (Settings.CurrentInstance, open message boxes): the pane tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' The add-in as the host program starts it: the host stand-in with the sample models copied to a
 ''' temporary folder, SWIntegration.ConnectToSW, and the Tools menu entry that builds the task pane.
@@ -38,6 +41,32 @@ Public Class PaneFixture
         Pane.Engine.CreateGroup(Path.Combine(Folder, "Projects.mdb"))
         Pane.PopulateWelcome()
     End Sub
+
+    ''' <summary>
+    ''' Clicks the button of the given text (without its &amp;) on the next dialog of this thread that
+    ''' has one (a message box, a file dialog), from a timer, as the user would. The list returned gets
+    ''' the message shown (Mono's message box keeps it in msgbox_text), or the dialog's title.
+    ''' </summary>
+    Public Shared Function Answer(button As String) As List(Of String)
+        Dim shown As New List(Of String)
+        Dim timer As New Timer With {.Interval = 20}
+        AddHandler timer.Tick,
+            Sub()
+                For Each box As Form In Application.OpenForms
+                    If box.InvokeRequired Then Continue For
+                    For Each c As Control In box.Controls
+                        If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = button Then
+                            timer.Dispose()
+                            shown.Add(If(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(box), box.Text))
+                            DirectCast(c, Button).PerformClick()
+                            Return
+                        End If
+                    Next
+                Next
+            End Sub
+        timer.Start()
+        Return shown
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Addin.DisconnectFromSW()

@@ -11,11 +11,12 @@ namespace Titan.Rules.Execution
         UnrecognizedReference,
         ArgumentException,
 
-        // The names the callers use. Division is done in doubles and gives infinity, not an error,
-        // so DivideByZero is never produced; it is read as a type mismatch.
+        // The names the callers use. A value of the wrong type fails to convert. Division is done in
+        // doubles and gives infinity, not an error, so DivideByZero is never produced; it is read as
+        // a failed conversion too.
         BadFunctionArguments = ArgumentException,
-        BadValueType = TypeMismatch,
-        DivideByZero = TypeMismatch,
+        BadValueType = ConvertFailed,
+        DivideByZero = ConvertFailed,
         InvalidFunctionName = UnrecognizedFunction,
         InvalidName = UnrecognizedReference,
     }
