@@ -13,15 +13,11 @@ Public Class FormAndRulesTests
         Return f
     End Function
 
-    Private Shared Function Current(Of T)(f As PaneFixture) As T
-        Return CObj(f.Pane.Wizard.GetCurrentGroup().GetCurrentStep().GetStepUntyped(False))
-    End Function
-
     ' Form page, Add, the fields as given, Create.
     Private Shared Sub AddInput(f As PaneFixture, name As String, type As String, Optional min As String = "", Optional max As String = "", Optional increment As String = "", Optional items As String = "")
         f.Pane.mListInputsStep.Activate(True)
         f.Pane.mListInputsStep.GetStep(False).btnAdd.PerformClick()
-        Dim page = Current(Of FormAddInputPage)(f)
+        Dim page = f.Current(Of FormAddInputPage)()
         page.txtItemName.Text = name
         page.cboItemType.Text = type
         page.txtItemMinimumValue.Text = min
@@ -68,7 +64,7 @@ Public Class FormAndRulesTests
             list.lvwFormItems.SelectedItems.Clear()
             list.lvwFormItems.Items(0).Selected = True
             list.btnEdit.PerformClick()
-            Dim page = Current(Of FormAddInputPage)(f)
+            Dim page = f.Current(Of FormAddInputPage)()
             Assert.Equal({"Colour", Strings.InputType_DropDown}, {page.txtItemName.Text, page.cboItemType.Text})
             page.btnCreate.PerformClick()
             ' The items come back one a line and are stored unchanged.
@@ -89,7 +85,7 @@ Public Class FormAndRulesTests
                          stored.Select(Function(i) String.Join(" ", i.InputType, i.MinimumValue, i.MaximumValue, i.Increment, i.ListData)))
 
             f.Pane.mListInputsStep.GetStep(False).btnAdd.PerformClick()
-            Dim page = Current(Of FormAddInputPage)(f)
+            Dim page = f.Current(Of FormAddInputPage)()
             Assert.False(page.btnCreate.Enabled)
             Assert.Equal(Strings.ctlForm_InputTooShort, page.Errors.GetError(page.txtItemName))
             Dim said = PaneFixture.Answer("OK")
@@ -134,12 +130,12 @@ Public Class FormAndRulesTests
             group.UpdateConfigDriven(part, True)
 
             f.Pane.mRulesGroup.Activate()
-            Dim summary = Current(Of RuleSummaryPage)(f)
+            Dim summary = f.Current(Of RuleSummaryPage)()
             Assert.Equal({"5", "5", "1", "1", "1", "1", "1"}, {summary.lblTotalTotal.Text, summary.lblIncompleteTotal.Text, summary.lblTotalFileName.Text,
                          summary.lblTotalConfiguration.Text, summary.lblTotalCustomProperty.Text, summary.lblTotalDimension.Text, summary.lblTotalFeature.Text})
             summary.chkDimensionRules.Checked = True
             summary.btnEdit.PerformClick()
-            Dim rows = Current(Of RulesPage)(f).tvwCapture.lvwOutputRules.Items
+            Dim rows = f.Current(Of RulesPage)().tvwCapture.lvwOutputRules.Items
             Assert.Equal("Frame.Gap", Assert.Single(rows.Cast(Of ListViewItem)()).SubItems(6).Text)
         End Using
     End Sub
@@ -152,10 +148,10 @@ Public Class FormAndRulesTests
             width.DefaultValue = "21"
             f.Pane.Engine.Group("Frame").Save(width, "Width", "")
             f.Pane.mRulesGroup.Activate()
-            Dim summary = Current(Of RuleSummaryPage)(f)
+            Dim summary = f.Current(Of RuleSummaryPage)()
             summary.chkAllRules.Checked = True
             summary.btnEdit.PerformClick()
-            Dim rules = Current(Of RulesPage)(f)
+            Dim rules = f.Current(Of RulesPage)()
             Assert.True(rules.chkMissingRulesOnly.Checked)
             rules.tvwCapture.lvwOutputRules.Items(0).Selected = True
 

@@ -36,6 +36,11 @@ Public Class PaneFixture
         End Get
     End Property
 
+    ''' <summary>The page of the wizard's current step.</summary>
+    Friend Function Current(Of T As Control)() As T
+        Return DirectCast(Pane.Wizard.GetCurrentGroup().GetCurrentStep().GetStepUntyped(False), T)
+    End Function
+
     ''' <summary>A new project database in the folder, as Welcome's open dialog makes one from a new file name.</summary>
     Public Sub CreateDatabase()
         Pane.Engine.CreateGroup(Path.Combine(Folder, "Projects.mdb"))

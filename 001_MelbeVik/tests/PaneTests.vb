@@ -18,10 +18,6 @@ Public Class PaneTests
         button.NotifyClick(New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
     End Sub
 
-    Private Shared Function Current(Of T As Control)(f As PaneFixture) As T
-        Return DirectCast(f.Pane.Wizard.GetCurrentGroup().GetCurrentStep().GetStepUntyped(False), T)
-    End Function
-
     ''' <summary>
     ''' Welcome's create/open button, with the file typed into its dialog. The dialog starts in the
     ''' file's folder: Mono's would start in the last one used, maybe a deleted test folder, and
@@ -29,7 +25,7 @@ Public Class PaneTests
     ''' </summary>
     Private Shared Sub ChooseDatabase(f As PaneFixture, file As String)
         Click(Bar(f)(0))
-        Dim page = Current(Of WelcomePage)(f)
+        Dim page = f.Current(Of WelcomePage)()
         page.ofdOpendatabase.InitialDirectory = f.Folder
         page.ofdOpendatabase.FileName = file
         PaneFixture.Answer("Open")
@@ -37,7 +33,7 @@ Public Class PaneTests
     End Sub
 
     Private Shared Sub UseActiveModel(f As PaneFixture)
-        Current(Of CaptureSelectProjectPage)(f).btnCurrentOpenModel.PerformClick()
+        f.Current(Of CaptureSelectProjectPage)().btnCurrentOpenModel.PerformClick()
     End Sub
 
     <Fact>
@@ -45,23 +41,23 @@ Public Class PaneTests
         Using f As New PaneFixture("Frame.sldasm")
             Assert.Equal({True, False, False, False, False, False}, Enabled(f))
             Click(Bar(f)(2))
-            Current(Of WelcomePage)(f)
+            f.Current(Of WelcomePage)()
             ChooseDatabase(f, Path.Combine(f.Folder, "Projects.mdb"))
             Assert.Equal({True, True, False, False, False, False}, Enabled(f))
             Assert.True(Bar(f)(1).IsChecked)
             UseActiveModel(f)
             Assert.Equal({True, True, True, True, True, False}, Enabled(f))
             Click(Bar(f)(3))
-            Current(Of FormPage)(f)
+            f.Current(Of FormPage)()
             Assert.Equal({False, False, False, True, False, False}, Bar(f).Take(6).Select(Function(b) b.IsChecked))
             Click(Bar(f)(4))
-            Current(Of RuleSummaryPage)(f)
+            f.Current(Of RuleSummaryPage)()
             Click(Bar(f)(2))
-            Current(Of CapturePage)(f)
+            f.Current(Of CapturePage)()
             Click(Bar(f)(1))
-            Current(Of CaptureSelectProjectPage)(f)
+            f.Current(Of CaptureSelectProjectPage)()
             Click(Bar(f)(0))
-            Current(Of WelcomePage)(f)
+            f.Current(Of WelcomePage)()
             Assert.True(Bar(f)(0).IsChecked)
         End Using
     End Sub
@@ -72,7 +68,7 @@ Public Class PaneTests
             ChooseDatabase(f, Path.Combine(f.Folder, "Projects.mdb"))
             UseActiveModel(f)
             Click(Bar(f)(0))
-            Dim page = Current(Of WelcomePage)(f)
+            Dim page = f.Current(Of WelcomePage)()
             Assert.Equal(Strings.ctlWelcome_lblNumberOfProjects_Text_1_Ready, page.lblNumberOfProjects.Text)
             Assert.Equal(String.Format(Strings.ctlWelcome_lblNumberOfReadyModels_Text, 0), page.lblNumberOfReadyModels.Text)
             ' An input and a rule for each of the project's rule rows make it ready to run.
@@ -98,13 +94,13 @@ Public Class PaneTests
                 UseActiveModel(f)
                 ChooseDatabase(f, Path.Combine(f.Folder, "Second.mdb"))
                 Click(Bar(f)(0))
-                Assert.Equal(String.Format(Strings.ctlWelcome_lblNumberOfProjects_Text, 0), Current(Of WelcomePage)(f).lblNumberOfProjects.Text)
+                Assert.Equal(String.Format(Strings.ctlWelcome_lblNumberOfProjects_Text, 0), f.Current(Of WelcomePage)().lblNumberOfProjects.Text)
                 ChooseDatabase(f, first)
                 Assert.Equal(String.Format(Strings.SWTaskPane_lblActiveDatabase, "First"), f.Pane.lblActiveDabase.Text)
                 Assert.Contains(first, File.ReadAllText(Path.Combine(Environment.GetFolderPath(
                     Environment.SpecialFolder.LocalApplicationData), "QuadeFen Ltd", "QuadeFenXpress2008", "Settings.xml")))
                 Using nextStart As New PaneFixture()
-                    Dim page = Current(Of WelcomePage)(nextStart)
+                    Dim page = nextStart.Current(Of WelcomePage)()
                     Assert.Equal(first, page.DatabasePath)
                     Assert.Equal({True, True, False, False, False, False}, Enabled(nextStart))
                     Assert.Equal(Strings.ctlWelcome_lblNumberOfProjects_Text_1_Ready, page.lblNumberOfProjects.Text)
@@ -153,7 +149,7 @@ Public Class PaneTests
                 Assert.Null(f.Addin.TaskPane)
                 Assert.Null(f.Addin.Engine.Group)
                 Assert.True(f.App.ClickMenuItem(Assert.Single(f.App.GetMenuItems())))
-                Assert.Equal(projects, Current(Of WelcomePage)(f).DatabasePath)
+                Assert.Equal(projects, f.Current(Of WelcomePage)().DatabasePath)
                 Assert.Equal(Strings.SWTaskPane_lblActiveProject_NoProject, f.Pane.lblActiveProject.Text)
             End Using
         Finally

@@ -61,20 +61,16 @@ Public Class RunTests
         f.Pane.UpdateRuleState()
     End Sub
 
-    Private Shared Function Current(f As PaneFixture) As Control
-        Return f.Pane.Wizard.GetCurrentGroup().GetCurrentStep().GetStepUntyped(False)
-    End Function
-
     Private Shared Function Inputs(f As PaneFixture) As Dictionary(Of String, InputControl)
-        Return DirectCast(Current(f), RunPage).FormRunnerRunning.pnlInputContainer.Controls.OfType(Of InputControl)().ToDictionary(Function(c) c.InputName)
+        Return f.Current(Of RunPage)().FormRunnerRunning.pnlInputContainer.Controls.OfType(Of InputControl)().ToDictionary(Function(c) c.InputName)
     End Function
 
     ' Fills the run form as the user types and presses Create; the report page comes up.
     Private Shared Function Create(f As PaneFixture, length As String, code As String) As ReportPage
         Inputs(f)("Length").CurrentValue = length
         Inputs(f)("Code").CurrentValue = code
-        DirectCast(Current(f), RunPage).FormRunnerRunning.btnRun.PerformClick()
-        Return DirectCast(Current(f), ReportPage)
+        f.Current(Of RunPage)().FormRunnerRunning.btnRun.PerformClick()
+        Return f.Current(Of ReportPage)()
     End Function
 
     Private Shared Function Lines(node As TreeNode) As IEnumerable(Of TreeNode)
@@ -87,13 +83,13 @@ Public Class RunTests
             CaptureFrame(f)
             CapturePin(f)
 
-            DirectCast(Current(f), WelcomePage).btnRunModels.PerformClick()
-            Dim list As RunSelectProjectPage = DirectCast(Current(f), RunSelectProjectPage)
+            f.Current(Of WelcomePage)().btnRunModels.PerformClick()
+            Dim list As RunSelectProjectPage = f.Current(Of RunSelectProjectPage)()
             Assert.Equal({"Frame", "Pin"}, list.lsvModelList.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
             list.lsvModelList.Items(1).Selected = True
             list.btnRun.PerformClick()
 
-            Assert.Equal("Pin", DirectCast(Current(f), RunPage).FormRunnerRunning.ProjectName)
+            Assert.Equal("Pin", f.Current(Of RunPage)().FormRunnerRunning.ProjectName)
             Assert.Equal("S", Assert.Single(Inputs(f)).Value.CurrentValue)
         End Using
     End Sub
@@ -103,7 +99,7 @@ Public Class RunTests
         Using f As New PaneFixture("Frame.sldasm")
             CaptureFrame(f)
             ' One runnable project: Welcome's run link opens its form at once.
-            DirectCast(Current(f), WelcomePage).btnRunModels.PerformClick()
+            f.Current(Of WelcomePage)().btnRunModels.PerformClick()
 
             Create(f, "150", "B2")
 
@@ -119,7 +115,7 @@ Public Class RunTests
             Assert.Equal("B2", f.Pane.Engine.Group("Frame").GetInput("Code").CurrentValue)
 
             ' The same values again open the existing assembly.
-            DirectCast(Current(f), ReportPage).btnEdit.PerformClick()
+            f.Current(Of ReportPage)().btnEdit.PerformClick()
             Dim again As TreeNode = Create(f, "150", "B2").tvwReporting.Nodes(0)
             Assert.StartsWith(Path.Combine(f.Folder, "Frame B2.sldasm"), again.Text)
             Assert.Equal(1, again.Nodes.Count)
@@ -131,9 +127,9 @@ Public Class RunTests
         Using f As New PaneFixture("Frame.sldasm")
             CaptureFrame(f)
             CapturePin(f)
-            DirectCast(Current(f), WelcomePage).btnRunModels.PerformClick()
+            f.Current(Of WelcomePage)().btnRunModels.PerformClick()
             ' The open model's project is the one chosen.
-            DirectCast(Current(f), RunSelectProjectPage).btnRun.PerformClick()
+            f.Current(Of RunSelectProjectPage)().btnRun.PerformClick()
 
             Dim report As ReportPage = Create(f, "150", "B2")
             Dim steps = Lines(report.tvwReporting.Nodes(0)).ToList()
@@ -149,7 +145,7 @@ Public Class RunTests
             Assert.False(Directory.GetFiles(f.Folder, "*3*").Any())
 
             report.btnFinish.PerformClick()
-            Assert.Equal(2, DirectCast(Current(f), RunSelectProjectPage).lsvModelList.Items.Count)
+            Assert.Equal(2, f.Current(Of RunSelectProjectPage)().lsvModelList.Items.Count)
         End Using
     End Sub
 
