@@ -158,7 +158,7 @@ Public Class FormAndRulesTests
             Dim seen As New List(Of String)
             WhenShown(Of RulesDialog)(
                 Sub(dialog)
-                    For Each formula In {"=Foo", "=Nope(1)", "=Sqrt(-1)", "=1+"}
+                    For Each formula In {"=Foo", "=Nope(1)", "=Sqrt(-1)", "=""a""*2", "=1+"}
                         dialog.Rule = formula
                         seen.Add(dialog.lblResult.Text & If(dialog.txtFormulaResult.BackColor = Drawing.Color.Salmon, "!", ""))
                     Next
@@ -171,7 +171,7 @@ Public Class FormAndRulesTests
                 End Sub)
             rules.btnBuild.PerformClick()
 
-            Assert.Equal({"[NAME]!", "[FUNCTION]!", "[ARGUMENTS]!", Strings.InvalidFormula & "!", "42"},
+            Assert.Equal({"[NAME]!", "[FUNCTION]!", "[ARGUMENTS]!", "[VALUE]!", Strings.InvalidFormula & "!", "42"},
                          seen.Select(Function(s) s.Replace(String.Format(Strings.ctlRulesBuilder_lblResult_Text, ""), "")))
             Assert.Empty(rules.tvwCapture.lvwOutputRules.Items)
             rules.chkMissingRulesOnly.Checked = False
