@@ -11,6 +11,8 @@ Public Class PaneFixture
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
     Public ReadOnly App As New SldWorksClass
     Public ReadOnly Addin As New SWIntegration
+    ' Welcome's dialog keeps the last database in the settings; a test leaves them as it found them.
+    Private ReadOnly mLastDatabase As String = Settings.CurrentInstance.General.LastDatabase
 
     ''' <summary>Opens the named sample models, the last one active, then shows the pane.</summary>
     Public Sub New(ParamArray models As String())
@@ -75,6 +77,7 @@ Public Class PaneFixture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Addin.DisconnectFromSW()
+        Settings.CurrentInstance.General.LastDatabase = mLastDatabase
         Directory.Delete(Folder, True)
     End Sub
 End Class

@@ -86,75 +86,60 @@ Public Class PaneTests
 
     <Fact>
     Public Sub WelcomeCreatesAndOpensDatabasesAndTheNextStartOpensTheLast()
-        Dim last = Settings.CurrentInstance.General.LastDatabase
-        Try
-            Using f As New PaneFixture("Frame.sldasm")
-                Dim first = Path.Combine(f.Folder, "First.mdb")
-                ChooseDatabase(f, first)
-                UseActiveModel(f)
-                ChooseDatabase(f, Path.Combine(f.Folder, "Second.mdb"))
-                Click(Bar(f)(0))
-                Assert.Equal(String.Format(Strings.ctlWelcome_lblNumberOfProjects_Text, 0), f.Current(Of WelcomePage)().lblNumberOfProjects.Text)
-                ChooseDatabase(f, first)
-                Assert.Equal(String.Format(Strings.SWTaskPane_lblActiveDatabase, "First"), f.Pane.lblActiveDabase.Text)
-                Assert.Contains(first, File.ReadAllText(Path.Combine(Environment.GetFolderPath(
-                    Environment.SpecialFolder.LocalApplicationData), "QuadeFen Ltd", "QuadeFenXpress2008", "Settings.xml")))
-                Using nextStart As New PaneFixture()
-                    Dim page = nextStart.Current(Of WelcomePage)()
-                    Assert.Equal(first, page.DatabasePath)
-                    Assert.Equal({True, True, False, False, False, False}, Enabled(nextStart))
-                    Assert.Equal(Strings.ctlWelcome_lblNumberOfProjects_Text_1_Ready, page.lblNumberOfProjects.Text)
-                End Using
+        Using f As New PaneFixture("Frame.sldasm")
+            Dim first = Path.Combine(f.Folder, "First.mdb")
+            ChooseDatabase(f, first)
+            UseActiveModel(f)
+            ChooseDatabase(f, Path.Combine(f.Folder, "Second.mdb"))
+            Click(Bar(f)(0))
+            Assert.Equal(String.Format(Strings.ctlWelcome_lblNumberOfProjects_Text, 0), f.Current(Of WelcomePage)().lblNumberOfProjects.Text)
+            ChooseDatabase(f, first)
+            Assert.Equal(String.Format(Strings.SWTaskPane_lblActiveDatabase, "First"), f.Pane.lblActiveDabase.Text)
+            Assert.Contains(first, File.ReadAllText(Path.Combine(Environment.GetFolderPath(
+                Environment.SpecialFolder.LocalApplicationData), "QuadeFen Ltd", "QuadeFenXpress2008", "Settings.xml")))
+            Using nextStart As New PaneFixture()
+                Dim page = nextStart.Current(Of WelcomePage)()
+                Assert.Equal(first, page.DatabasePath)
+                Assert.Equal({True, True, False, False, False, False}, Enabled(nextStart))
+                Assert.Equal(Strings.ctlWelcome_lblNumberOfProjects_Text_1_Ready, page.lblNumberOfProjects.Text)
             End Using
-        Finally
-            Settings.CurrentInstance.General.LastDatabase = last
-        End Try
+        End Using
     End Sub
 
     <Fact>
     Public Sub AFileThatIsNotADatabaseGivesTheMessageAndThePaneGoesOn()
-        Dim last = Settings.CurrentInstance.General.LastDatabase
-        Try
-            Using f As New PaneFixture("Frame.sldasm")
-                Dim projects = Path.Combine(f.Folder, "Projects.mdb"), notes = Path.Combine(f.Folder, "Notes.mdb")
-                ChooseDatabase(f, projects)
-                UseActiveModel(f)
-                File.WriteAllText(notes, "not a database")
-                Dim said = PaneFixture.Answer("OK")
-                ChooseDatabase(f, notes)
-                Assert.StartsWith(Strings.XpressEngine_DatabaseException & " (", Assert.Single(said))
-                Assert.Equal(Strings.SWTaskPane_lblActiveDatabase_NoDatabase, f.Pane.lblActiveDabase.Text)
-                Assert.Equal(Strings.SWTaskPane_lblActiveProject_NoProject, f.Pane.lblActiveProject.Text)
-                Assert.Equal({True, False, False, False, False, False}, Enabled(f))
-                ChooseDatabase(f, projects)
-                UseActiveModel(f)
-                Assert.Equal("Frame", f.Pane.ProjectModel)
-            End Using
-        Finally
-            Settings.CurrentInstance.General.LastDatabase = last
-        End Try
+        Using f As New PaneFixture("Frame.sldasm")
+            Dim projects = Path.Combine(f.Folder, "Projects.mdb"), notes = Path.Combine(f.Folder, "Notes.mdb")
+            ChooseDatabase(f, projects)
+            UseActiveModel(f)
+            File.WriteAllText(notes, "not a database")
+            Dim said = PaneFixture.Answer("OK")
+            ChooseDatabase(f, notes)
+            Assert.StartsWith(Strings.XpressEngine_DatabaseException & " (", Assert.Single(said))
+            Assert.Equal(Strings.SWTaskPane_lblActiveDatabase_NoDatabase, f.Pane.lblActiveDabase.Text)
+            Assert.Equal(Strings.SWTaskPane_lblActiveProject_NoProject, f.Pane.lblActiveProject.Text)
+            Assert.Equal({True, False, False, False, False, False}, Enabled(f))
+            ChooseDatabase(f, projects)
+            UseActiveModel(f)
+            Assert.Equal("Frame", f.Pane.ProjectModel)
+        End Using
     End Sub
 
     <Fact>
     Public Sub CloseClosesProjectAndPaneAndTheMenuEntryOpensItAgain()
-        Dim last = Settings.CurrentInstance.General.LastDatabase
-        Try
-            Using f As New PaneFixture("Frame.sldasm")
-                Dim projects = Path.Combine(f.Folder, "Projects.mdb")
-                ChooseDatabase(f, projects)
-                UseActiveModel(f)
-                Dim pane = f.Pane
-                Click(Bar(f)(6))
-                Assert.True(pane.IsDisposed)
-                Assert.Null(f.Addin.TaskPane)
-                Assert.Null(f.Addin.Engine.Group)
-                Assert.True(f.App.ClickMenuItem(Assert.Single(f.App.GetMenuItems())))
-                Assert.Equal(projects, f.Current(Of WelcomePage)().DatabasePath)
-                Assert.Equal(Strings.SWTaskPane_lblActiveProject_NoProject, f.Pane.lblActiveProject.Text)
-            End Using
-        Finally
-            Settings.CurrentInstance.General.LastDatabase = last
-        End Try
+        Using f As New PaneFixture("Frame.sldasm")
+            Dim projects = Path.Combine(f.Folder, "Projects.mdb")
+            ChooseDatabase(f, projects)
+            UseActiveModel(f)
+            Dim pane = f.Pane
+            Click(Bar(f)(6))
+            Assert.True(pane.IsDisposed)
+            Assert.Null(f.Addin.TaskPane)
+            Assert.Null(f.Addin.Engine.Group)
+            Assert.True(f.App.ClickMenuItem(Assert.Single(f.App.GetMenuItems())))
+            Assert.Equal(projects, f.Current(Of WelcomePage)().DatabasePath)
+            Assert.Equal(Strings.SWTaskPane_lblActiveProject_NoProject, f.Pane.lblActiveProject.Text)
+        End Using
     End Sub
 
     ''' <summary>What the host stand-in prints while action runs: it prints its help calls.</summary>
