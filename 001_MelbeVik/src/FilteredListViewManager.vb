@@ -1,5 +1,3 @@
-Imports System.Collections.ObjectModel
-
 ''' <summary>
 ''' Filters a list view: Items holds every item, and the list shows those that Filter passes for
 ''' FilterString. Setting FilterString applies Filter again; setting Filter alone does not.

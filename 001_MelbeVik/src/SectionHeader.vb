@@ -1,6 +1,3 @@
-Imports System.Drawing.Drawing2D
-Imports System.Drawing.Imaging
-
 ''' <summary>
 ''' The title line of a section: draws its image (TransparentColor left out), then its text, and
 ''' a line along each side that DrawTop, DrawBottom, DrawLeft and DrawRight ask for. Active,
