@@ -157,6 +157,29 @@ public class EngineTests
         Assert.Equal(ErrorType.UnrecognizedReference, a.Value);
     }
 
+    [Fact]
+    public void SlotPutBackIntoItsScopeIsFoundAgain()
+    {
+        var g = NewEngine().GlobalScope;
+        var mv = Add(g, "Mv", 1.0);
+        var mr = g.Slots.Add("Mr");
+        mr.Rule = "Mv+1";
+        g.Slots.Remove(mv);
+        Assert.Equal(ErrorType.UnrecognizedReference, mr.Value);
+        g.Slots.Add(mv);
+        Assert.Equal(2.0, mr.Value);
+    }
+
+    [Theory]
+    [InlineData("Text(1234.5,\"#,##0.00\")", "1,234.50")]
+    [InlineData("Text(1234.567,\"#,##0.0\")", "1,234.6")]
+    [InlineData("Text(-1234.5,\"#,##0.00\")", "-1,234.50")]
+    [InlineData("Text(2.75,\"# ?/?\")", "2 3/4")]
+    public void TextKeepsTheWholePartOfNumberFormats(string rule, string expected)
+    {
+        Assert.Equal(expected, NewEngine().GlobalScope.Calculate(rule));
+    }
+
     // T6
     [Theory]
     [InlineData("Sum(1,2,3)", 6.0)]

@@ -1298,7 +1298,7 @@ namespace Titan.Rules.Common
 
                         // The rebuilt format no longer contains '?', so the recursive call moves
                         // on to the '#' or plain handling.
-                        return FormatDouble(value, multiDeno);
+                        return FormatDouble(Math.Truncate(value), multiDeno);
                     }
                 }
 
@@ -1348,23 +1348,12 @@ namespace Titan.Rules.Common
 
                 StringBuilder format2 = new StringBuilder();
 
-                //First case scenario, if there is a thousand separator
-                int thousandSep = placeholder.IndexOf("#,#");
+                // The placeholder's own "#,#" gives the integer part its group separators.
+                string formData = value.ToString(placeholder);
 
-                // If the placeholder contains "#,#", the integer part uses group separators and is
-                // rounded to a whole number.
-                if (thousandSep >= 0)
-                {
-                    format2.Append(value.ToString("#,0"));
-                }
-                else
-                {
-                    string formData = value.ToString(placeholder);
-
-                    // Only the integer part is kept here. The decimals are built separately below
-                    // so that each '#' and '0' placeholder can be honoured.
-                    format2.Append(((formData.Contains(".")) ? formData.Substring(0, formData.IndexOf(".")) : formData));
-                }
+                // Only the integer part is kept here. The decimals are built separately below
+                // so that each '#' and '0' placeholder can be honoured.
+                format2.Append(((formData.Contains(".")) ? formData.Substring(0, formData.IndexOf(".")) : formData));
 
                 int beginDecimal = -1;
 
@@ -1396,7 +1385,7 @@ namespace Titan.Rules.Common
                         NumberDecimalDigits = decimalLength
                     };
 
-                    string decimalValue = Math.Round((value - ((int)value)), decimalLength).ToString("N", dataFormat);
+                    string decimalValue = Math.Round(Math.Abs(value - ((int)value)), decimalLength).ToString("N", dataFormat);
 
                     if (decimalValue != "0")
                     {

@@ -326,6 +326,7 @@ namespace Titan.Rules.Execution {
 					lastParent.Scopes.mList.Remove(item);
 				}
 				mList.Insert(index, item);
+				mParent.Engine.CheckUnresolvedSlots(false, true);
 			}
 
 			/// <summary>
@@ -354,6 +355,7 @@ namespace Titan.Rules.Execution {
 					value.ChangeParentInternal(mParent);
 
 					mList[index] = value;
+					mParent.Engine.CheckUnresolvedSlots(false, true);
 				}
 			}
 
@@ -477,9 +479,6 @@ namespace Titan.Rules.Execution {
 				var engine = mParent.Engine;
 				var newSlot = new Slot(engine, name);
 				Add(newSlot);
-				// A new slot name may satisfy references that failed before, so pending references
-				// are retried.
-				engine.CheckUnresolvedSlots(false, true);
 				return newSlot;
 			}
 
@@ -502,6 +501,7 @@ namespace Titan.Rules.Execution {
 			public void Insert(int index, Slot item) {
 				item.ChangeParentInternal(mParent);
 				mList.Insert(index, item);
+				mParent.Engine.CheckUnresolvedSlots(false, true);
 			}
 
 			/// <summary>
@@ -528,6 +528,7 @@ namespace Titan.Rules.Execution {
 					value.ChangeParentInternal(mParent);
 
 					mList[index] = value;
+					mParent.Engine.CheckUnresolvedSlots(false, true);
 				}
 			}
 
@@ -542,6 +543,9 @@ namespace Titan.Rules.Execution {
 				if (item.Parent == mParent) throw new ArgumentException(Resources.ExArgumentAlreadyAdded);
 				item.ChangeParentInternal(mParent);
 				mList.Add(item);
+				// A slot put in the list may satisfy references that failed before, so pending
+				// references are retried.
+				mParent.Engine.CheckUnresolvedSlots(false, true);
 			}
 
 			/// <summary>
