@@ -87,9 +87,9 @@ Public Class CapturePageDrawAndConfig
 
     Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click
         OpenFileDialog.InitialDirectory = DefaultFolder
-        OpenFileDialog.ShowDialog()
+        ' A cancelled dialog changes nothing, nor does a blank file name.
+        If OpenFileDialog.ShowDialog() <> DialogResult.OK Then Return
         Dim fileName As String = OpenFileDialog.FileName
-        ' A blank file name changes nothing.
         If fileName <> "" Then
             lblDrawingName.Text = fileName
             RaiseEvent SetDrawing(fileName)

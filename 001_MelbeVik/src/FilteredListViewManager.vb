@@ -2,13 +2,15 @@
 ''' Filters a list view: Items holds every item, and the list shows those that Filter passes for
 ''' FilterString. Setting FilterString applies Filter again; setting Filter alone does not.
 ''' ItemCheck and ItemChecked pass on the list's events, except while this manager itself puts
-''' items into the list or takes them out.
+''' items into the list or takes them out. An ItemCheck handler that puts NewValue back to
+''' CurrentValue cancels the change: the tick stays and no ItemChecked goes on.
 ''' </summary>
 Friend Class FilteredListViewManager
 
     Private WithEvents mList As ListView
     Private mFilterString As String
     Private mFilling As Boolean
+    Private mCancelled As Boolean
 
     Public Event ItemCheck As ItemCheckEventHandler
     Public Event ItemChecked As ItemCheckedEventHandler
@@ -43,10 +45,20 @@ Friend Class FilteredListViewManager
 
     Private Sub mList_ItemCheck(ByVal sender As Object, ByVal e As ItemCheckEventArgs) Handles mList.ItemCheck
         If Not mFilling Then RaiseEvent ItemCheck(sender, e)
+        ' Mono's ListView sets the item's Checked whatever NewValue says, then raises ItemChecked.
+        mCancelled = e.NewValue = e.CurrentValue
     End Sub
 
     Private Sub mList_ItemChecked(ByVal sender As Object, ByVal e As ItemCheckedEventArgs) Handles mList.ItemChecked
-        If Not mFilling Then RaiseEvent ItemChecked(sender, e)
+        If mCancelled Then
+            ' Puts the tick back unseen.
+            mCancelled = False
+            mFilling = True
+            e.Item.Checked = Not e.Item.Checked
+            mFilling = False
+        ElseIf Not mFilling Then
+            RaiseEvent ItemChecked(sender, e)
+        End If
     End Sub
 
     ''' <summary>

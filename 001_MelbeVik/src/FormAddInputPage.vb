@@ -490,10 +490,8 @@ Friend Class FormAddInputPage
     Private Sub txtItemName_KeyDown(sender As Object, e As KeyEventArgs) Handles txtItemName.KeyDown
         Select Case e.KeyCode
             Case Keys.Enter
-                ' Enter saves directly. The controller is notified only after a successful save.
-                If ApplyChanges() Then
-                    mController.NotifyNextStepRequested()
-                End If
+                ' Enter does what Create does: the controller's handler saves once and returns to the list.
+                mController.NotifyNextStepRequested()
             Case Keys.Escape
                 RaiseEvent Cancel()
         End Select

@@ -156,6 +156,11 @@ Public Class CaptureTests
             Assert.Equal({"Description+", "Cost+"}, shown())
             Assert.Equal(2, Rows(f, "tab_PartParams", "[ParameterType] = 'Custom'"))
 
+            ' No keeps the tick and the property's rule.
+            PaneFixture.Answer("No")
+            list.Items(0).Checked = False
+            Assert.Equal({"Description+", "Cost+"}, shown())
+            Assert.Equal(2, Rows(f, "tab_PartParams", "[ParameterType] = 'Custom'"))
             Dim said = PaneFixture.Answer("Yes")
             list.Items(0).Checked = False
             Assert.Equal(Strings.ctlCaptureModel_UncapCPConfirmMessage, Assert.Single(said))
@@ -179,6 +184,10 @@ Public Class CaptureTests
             dc.btnAdd.PerformClick()
             Assert.Equal(1, Rows(f, "QuadeFenDrawings", "[AssemblyType] = 'Frame' AND [DrawingFileName] = '" & drawing & "'"))
             dc.btnDelete.PerformClick()
+            Assert.Equal(0, Rows(f, "QuadeFenDrawings", "1 = 1"))
+            ' Cancel in the dialog changes nothing.
+            PaneFixture.Answer("Cancel")
+            dc.btnAdd.PerformClick()
             Assert.Equal(0, Rows(f, "QuadeFenDrawings", "1 = 1"))
         End Using
     End Sub

@@ -89,10 +89,16 @@ Public Class FormAndRulesTests
             Assert.False(page.btnCreate.Enabled)
             Assert.Equal(Strings.ctlForm_InputTooShort, page.Errors.GetError(page.txtItemName))
             Dim said = PaneFixture.Answer("OK")
+            ' Enter in the Name box does what Create does: one save, back to the list.
+            page.txtItemName.Text = "Depth"
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(page.txtItemName, {New KeyEventArgs(Keys.Enter)})
+            Assert.IsType(Of FormPage)(f.Current(Of Control)())
+            f.Pane.mListInputsStep.GetStep(False).btnAdd.PerformClick()
+            page = f.Current(Of FormAddInputPage)()
             page.txtItemName.Text = "width"
             page.btnCreate.PerformClick()
             Assert.Equal(Strings.ctlForm_InputAlreadyExists, Assert.Single(said))
-            Assert.Equal(5, f.Pane.Engine.Group("Frame").GetInputs(True).Length)
+            Assert.Equal(6, f.Pane.Engine.Group("Frame").GetInputs(True).Length)
         End Using
     End Sub
 
