@@ -3,7 +3,8 @@
 // opens the model files named on its command line, the last one active, and shows the host's part
 // of the screen: the Tools menu with the entries the add-in added, the open documents, the active
 // document's features and dimensions (a click selects one, as a click in the host's graphics or
-// tree does) and, beside the model view, the add-in's task pane.
+// tree does), its configurations and, beside the model view, the add-in's task pane. What a
+// window's handler lets through shows in a message box, as on .NET, instead of ending the program.
 //   Host.exe [model file]...
 using System;
 using System.Drawing;
@@ -11,6 +12,7 @@ using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using SolidWorks.Interop.sldworks;
+using SolidWorks.Interop.swconst;
 
 namespace Host
 {
@@ -20,6 +22,7 @@ namespace Host
         private static void Main(string[] args)
         {
             Application.EnableVisualStyles();
+            Application.ThreadException += (s, e) => MessageBox.Show(e.Exception.GetType().Name + ": " + e.Exception.Message, "CAD host");
             Application.Run(new HostForm(args));
         }
     }
@@ -33,6 +36,7 @@ namespace Host
         private readonly MelbeVik.SWIntegration addin = new MelbeVik.SWIntegration();
         private readonly string[] files;
         private readonly ToolStripMenuItem toolsMenu = new ToolStripMenuItem("Tools");
+        private readonly ToolStripMenuItem configurationMenu = new ToolStripMenuItem("Configuration");
         private readonly ListBox documents = new ListBox { Dock = DockStyle.Top, Height = 120, IntegralHeight = false };
         private readonly TreeView tree = new TreeView { Dock = DockStyle.Fill, HideSelection = false };
         private readonly Label modelView = new Label { Dock = DockStyle.Fill, BackColor = Color.White, TextAlign = ContentAlignment.MiddleCenter };
@@ -46,12 +50,17 @@ namespace Host
             Size = new Size(1300, 850);
             MenuStrip menu = new MenuStrip();
             ToolStripMenuItem fileMenu = new ToolStripMenuItem("File");
+            fileMenu.DropDownItems.Add("New part", null, (s, e) => app.NewDocument((int)swDocumentTypes_e.swDocPART));
+            fileMenu.DropDownItems.Add("New assembly", null, (s, e) => app.NewDocument((int)swDocumentTypes_e.swDocASSEMBLY));
             fileMenu.DropDownItems.Add("Open...", null, (s, e) => OpenWithDialog());
+            fileMenu.DropDownItems.Add("Save", null, (s, e) => Save());
             fileMenu.DropDownItems.Add("Close", null, (s, e) => { if (app.IActiveDoc2 != null) app.CloseDoc(app.IActiveDoc2.GetPathName()); });
             fileMenu.DropDownItems.Add("Exit", null, (s, e) => Close());
             toolsMenu.DropDownOpening += (s, e) => FillToolsMenu();
             toolsMenu.DropDownItems.Add(""); // a menu opens only with an item; FillToolsMenu replaces it
-            menu.Items.AddRange(new ToolStripItem[] { fileMenu, toolsMenu });
+            configurationMenu.DropDownOpening += (s, e) => FillConfigurationMenu();
+            configurationMenu.DropDownItems.Add("");
+            menu.Items.AddRange(new ToolStripItem[] { fileMenu, configurationMenu, toolsMenu });
             documents.SelectedIndexChanged += (s, e) => ActivateDocument(documents.SelectedIndex < 0 ? null : listed[documents.SelectedIndex]);
             tree.NodeMouseClick += (s, e) => ((ModelDocClass)app.IActiveDoc2).UserSelect((string)e.Node.Tag);
             Panel left = new Panel { Dock = DockStyle.Left, Width = 300 };
@@ -92,6 +101,13 @@ namespace Host
                 if (dialog.ShowDialog(this) == DialogResult.OK) Open(dialog.FileName);
         }
 
+        private void Save()
+        {
+            int errors = 0, warnings = 0;
+            if (app.IActiveDoc2 != null && !app.IActiveDoc2.Save3((int)swSaveAsOptions_e.swSaveAsOptions_Silent, ref errors, ref warnings))
+                MessageBox.Show(this, "Cannot save " + app.IActiveDoc2.GetTitle() + " (error " + errors + ").", Text);
+        }
+
         private void ActivateDocument(ModelDoc2 doc)
         {
             int errors = 0;
@@ -105,6 +121,14 @@ namespace Host
             toolsMenu.DropDownItems.Clear();
             foreach (string item in app.GetMenuItems())
                 toolsMenu.DropDownItems.Add(item.Split('@')[0], null, (s, e) => app.ClickMenuItem(item));
+        }
+
+        // The active document's configurations; a click shows one.
+        private void FillConfigurationMenu()
+        {
+            configurationMenu.DropDownItems.Clear();
+            foreach (string name in app.IActiveDoc2 == null ? new string[0] : (string[])app.IActiveDoc2.GetConfigurationNames())
+                configurationMenu.DropDownItems.Add(name, null, (s, e) => app.IActiveDoc2.ShowConfiguration2(name));
         }
 
         // Follows the open documents and the active one, whoever opened, activated or closed them.
