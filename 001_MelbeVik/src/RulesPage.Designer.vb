@@ -61,7 +61,7 @@ Partial Class RulesPage
         Me.TableLayoutPanel1.Controls.Add(Me.optList, 1, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.tvwCapture, 0, 1)
         Me.TableLayoutPanel1.Controls.Add(Me.chkMissingRulesOnly, 0, 2)
-        Me.TableLayoutPanel1.Controls.Add(Me.btnSummary, 1, 2)
+        Me.TableLayoutPanel1.Controls.Add(Me.btnSummary, 1, 3)
         Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
         '
         'tvwCapture
