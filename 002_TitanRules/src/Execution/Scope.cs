@@ -326,7 +326,6 @@ namespace Titan.Rules.Execution {
 					lastParent.Scopes.mList.Remove(item);
 				}
 				mList.Insert(index, item);
-				mParent.Engine.CheckUnresolvedSlots(false, true);
 			}
 
 			/// <summary>
@@ -355,7 +354,6 @@ namespace Titan.Rules.Execution {
 					value.ChangeParentInternal(mParent);
 
 					mList[index] = value;
-					mParent.Engine.CheckUnresolvedSlots(false, true);
 				}
 			}
 
