@@ -803,7 +803,7 @@ namespace Titan.Rules.Common
 						// Replace the wildcard
 						if ('*'.Equals(c))
 							pattern.Append( ".*?" );
-						else
+						else if (!'?'.Equals(c))
 							pattern.Append( c );
 					}
 
@@ -877,6 +877,7 @@ namespace Titan.Rules.Common
 		{
 			return
 				(value is double) ||
+				(value is int) ||
 				(value is DateTime) ||
 				((double.TryParse(value as string, out double d))) ||
 				((!strict) && ((DateTime.TryParse(value as string, out DateTime dt))));
@@ -891,9 +892,9 @@ namespace Titan.Rules.Common
 		}
 		private object DoubleConvert(object value)
 		{
-			if (value is double)
+			if ((value is double) || (value is int))
 			{
-				return (double)value;
+				return Convert.ToDouble(value);
 			}
 			else if (value is DateTime)
 			{
