@@ -233,15 +233,16 @@ namespace Titan.Rules.Execution
 				// not yet been lowered.
 				CheckUnresolvedSlots(true, false);
 				InstructionList[] results = EvaluateAll(mPendingUpdates);
+				mPendingUpdateIds.Clear();
+				mPendingUpdates.Clear();
+				// Lowered before the pending updates run, so any updates started during that
+				// run are executed rather than queued.
+				mSuppressionLevel = nextLevel;
 				foreach (InstructionList il in results) {
 					// Passing false runs each list immediately instead of queueing it again.
 					Execute(il, false);
 				}
-				mPendingUpdateIds.Clear();
-				mPendingUpdates.Clear();
 			}
-			// Lowered only after the pending updates have run, so any updates started during that
-			// run are still executed rather than queued.
 			mSuppressionLevel = nextLevel;
 
 			// Raise events one last time
