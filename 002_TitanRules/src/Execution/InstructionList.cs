@@ -1064,9 +1064,19 @@ namespace Titan.Rules.Execution {
 							stack.Pop();
 						}
 
-						// Skip forward to the end of the protected block.
+						// Skip forward to the end of the protected block, passing over any nested
+						// protected blocks whole.
+						int nested = 0;
 						for ( pc++ ; pc < mInstructions.Length ; pc++ ) {
 							var code = mInstructions[ pc ].Code;
+							if ( code == InstructionCode.BeginCatch ) {
+								nested++;
+								continue;
+							}
+							if ( nested > 0 && ( code == InstructionCode.EndCatch_PushBoolean || code == InstructionCode.EndCatch_PushCode ) ) {
+								nested--;
+								continue;
+							}
 							if ( code == InstructionCode.EndCatch_PushBoolean ) {
 								stack.Push( new Value( true ) );
 								break;
