@@ -186,8 +186,8 @@ namespace Titan.Rules.Execution {
 			}
 
 			string[] newPath = (string[])mPath.Clone();
-			// Only this scope's own path is updated. The cached paths of child scopes and slots
-			// are not touched here.
+			// This scope's own path is updated here. The cached paths of child scopes and slots
+			// are rebuilt once the new name is set.
 			newPath[newPath.Length - 1] = newName;
 
 			// The event arguments are built before the fields change, so they still carry the old
@@ -195,6 +195,7 @@ namespace Titan.Rules.Execution {
 			var e = new ScopeNameChangedEventArgs(this, mName, newName);
 			mName = newName;
 			mPath = newPath;
+			PropagateChangedParent(mParent);
 			OnNameChanged(e);
 		}
 
@@ -206,7 +207,7 @@ namespace Titan.Rules.Execution {
 				// then a move into its own subtree. Any of these throws before any state changes.
 				if (newParent.mEngine != mEngine) throw new InvalidOperationException();
 				if (newParent.IsNameInUse(mName)) throw new InvalidOperationException();
-				if (ChangeParentInternal_IsChild(this, newParent)) throw new InvalidOperationException();
+				if (newParent == this || ChangeParentInternal_IsChild(this, newParent)) throw new InvalidOperationException();
 			}
 
 			// Paths are rebuilt before mParent is set. PropagateChangedParent reads
@@ -234,6 +235,7 @@ namespace Titan.Rules.Execution {
 
 		private void PropagateChangedParent(Scope newParent) {
 			var newPath = new List<string>();
+			mRoot = (newParent == null) ? null : ((newParent.Root == null) ? newParent : newParent.Root);
 			if (newParent != null) newPath.AddRange(newParent.mPath);
 			// For example, a parent path ["root","a"] with name "b" gives ["root","a","b"].
 			// Children then extend this new array.
@@ -347,11 +349,15 @@ namespace Titan.Rules.Execution {
 					Scope oldValue = mList[index];
 					if (oldValue == value) return;
 
-					// The replaced scope is detached before the new one is attached. If attaching
-					// throws, the old scope is left without a parent but still sits in the list.
-					oldValue.ChangeParentInternal(null);
-
+					// The new scope is attached before the replaced one is detached. If attaching
+					// throws, the old scope keeps its parent and its place in the list.
+					var lastParent = value.Parent;
 					value.ChangeParentInternal(mParent);
+
+					oldValue.ChangeParentInternal(null);
+					if (lastParent != null && lastParent != mParent) {
+						lastParent.Scopes.mList.Remove(value);
+					}
 
 					mList[index] = value;
 				}
