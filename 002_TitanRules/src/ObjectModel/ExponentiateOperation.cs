@@ -6,7 +6,7 @@ namespace Titan.Rules.ObjectModel
 	public sealed class ExponentiateOperation : BinaryOperationBase
 	{
 		public ExponentiateOperation()
-			: base(4, true, "^")
+			: base(4, false, "^")
 		{
 		}
 	}
