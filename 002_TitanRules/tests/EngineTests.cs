@@ -45,6 +45,7 @@ public class EngineTests
         Assert.True(tree.References[1].IsGlobal);
         Assert.Equal("Twice", tree.FunctionCalls.Single().Name);
         Assert.Equal("IF(Width>2,!Sub!X,Twice(1))", tree.Root.ToString(En));
+        Assert.Equal("2^(3^2)", ExpressionParser.Parse("2^(3^2)", En).Root.ToString(En));
     }
 
     // T2
@@ -108,6 +109,9 @@ public class EngineTests
         sub.Parent = inner;
         Assert.Equal(new[] { "Global", "Inner", "Sub", "X" }, sub.Slots["X"].GetPath());
         Assert.Equal(5.0, g.Calculate("Inner!Sub!X"));
+        inner.Name = "Outer";
+        Assert.Equal(new[] { "Global", "Outer", "Sub", "X" }, sub.Slots["X"].GetPath());
+        Assert.Throws<InvalidOperationException>(() => sub.Scopes.Add(sub));
     }
 
     // T5
@@ -197,6 +201,7 @@ public class EngineTests
     [InlineData("ANDALSO(FALSE,Nope)", false)]
     [InlineData("ORELSE(TRUE,Nope)", true)]
     [InlineData("ISERROR(Nope)", true)]
+    [InlineData("ISERROR(Nope+ISERROR(1))", true)]
     [InlineData("NUMBER(\"2.5\")+VALUE(\"1\")", 3.5)]
     [InlineData("STRING(1.5)&BOOLEAN(1)", "1.5TRUE")]
     [InlineData("DATETIME(43832)=DATETIME(\"2020-01-02\")", true)]
@@ -213,13 +218,16 @@ public class EngineTests
         var table = new DataTable();
         table.Columns.Add("Size", typeof(double));
         table.Columns.Add("Name", typeof(string));
-        table.Rows.Add(1.0, "small");
-        table.Rows.Add(2.0, "large");
+        table.Columns.Add("Count", typeof(int));
+        table.Rows.Add(1.0, "small", 3);
+        table.Rows.Add(2.0, "large", 5);
         var manager = new TableManager();
         manager.AddTable("Sizes", table);
         var engine = NewEngine();
         engine.AddFunctions(new TableFunctions(manager));
         Assert.Equal("large", engine.GlobalScope.Calculate("VLookup(2,\"sizes\",2,FALSE)"));
+        Assert.Equal(0.0, engine.GlobalScope.Calculate("DCount(\"sizes\",2,\"??????\")"));
+        Assert.Equal(1.0, engine.GlobalScope.Calculate("DCount(\"sizes\",3,\">4\")"));
     }
 
     // T7: the error values CalculationEngine shows as [NAME], [FUNCTION], [ARGUMENTS], [ERROR]
