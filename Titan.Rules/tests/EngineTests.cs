@@ -34,7 +34,6 @@ public class EngineTests
         return slot;
     }
 
-    // T1
     [Fact]
     public void ParseGivesTreeWithReferencesAndCalls()
     {
@@ -48,7 +47,6 @@ public class EngineTests
         Assert.Equal("2^(3^2)", ExpressionParser.Parse("2^(3^2)", En).Root.ToString(En));
     }
 
-    // T2
     [Fact]
     public void CalculateInScope()
     {
@@ -60,7 +58,6 @@ public class EngineTests
         Assert.Equal(string.Empty, g.Calculate(""));
     }
 
-    // T3
     [Fact]
     public void SlotsRecalculateDependentsAndQueueWhileSuppressed()
     {
@@ -93,7 +90,6 @@ public class EngineTests
         Assert.Equal(ErrorType.ConvertFailed, c.Value);
     }
 
-    // T4
     [Fact]
     public void ScopesAndPaths()
     {
@@ -114,7 +110,6 @@ public class EngineTests
         Assert.Throws<InvalidOperationException>(() => sub.Scopes.Add(sub));
     }
 
-    // T5
     [Fact]
     public void DependentsAreTrackedAndReleased()
     {
@@ -184,7 +179,6 @@ public class EngineTests
         Assert.Equal(expected, NewEngine().GlobalScope.Calculate(rule));
     }
 
-    // T6
     [Theory]
     [InlineData("Sum(1,2,3)", 6.0)]
     [InlineData("Round(2.345,2)", 2.35)]
@@ -230,7 +224,7 @@ public class EngineTests
         Assert.Equal(1.0, engine.GlobalScope.Calculate("DCount(\"sizes\",3,\">4\")"));
     }
 
-    // T7: the error values CalculationEngine shows as [NAME], [FUNCTION], [ARGUMENTS], [ERROR]
+    // The error values CalculationEngine shows as [NAME], [FUNCTION], [ARGUMENTS], [ERROR]
     [Theory]
     [InlineData("Nope*2", ErrorType.InvalidName)]
     [InlineData("Nope(1)", ErrorType.InvalidFunctionName)]
@@ -265,7 +259,6 @@ public class EngineTests
         Assert.Throws<InvalidRuleException>(() => g.Slots.Add("S").Rule = rule);
     }
 
-    // T8
     [Fact]
     public void CultureDecidesDecimalAndListSeparators()
     {
