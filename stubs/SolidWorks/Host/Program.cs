@@ -91,7 +91,7 @@ namespace Host
         {
             int errors = 0, warnings = 0;
             int docType = Array.IndexOf(Extensions, Path.GetExtension(file).ToLowerInvariant()) + 1;
-            if (app.OpenDoc6(file, docType, 1, "", ref errors, ref warnings) == null)
+            if (app.OpenDoc6(file, docType, (int)swOpenDocOptions_e.swOpenDocOptions_Silent, "", ref errors, ref warnings) == null)
                 MessageBox.Show(this, "Cannot open " + file + " (error " + errors + ").", Text);
         }
 
