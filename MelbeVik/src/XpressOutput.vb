@@ -18,8 +18,7 @@ Public Class XpressOutput
 
     Public Property Parent() As String
         Get
-            Dim x As String = MyParent
-            Return x
+            Return MyParent
         End Get
         Set(ByVal value As String)
             MyParent = value
@@ -27,8 +26,7 @@ Public Class XpressOutput
     End Property
     Public Property FieldName() As String
         Get
-            Dim x As String = MyFieldName
-            Return x
+            Return MyFieldName
         End Get
         Set(ByVal value As String)
             MyFieldName = value
@@ -36,8 +34,7 @@ Public Class XpressOutput
     End Property
     Public Property FullPath() As String
         Get
-            Dim x As String = MyFullPath
-            Return x
+            Return MyFullPath
         End Get
         Set(ByVal value As String)
             MyFullPath = value
@@ -54,8 +51,7 @@ Public Class XpressOutput
 
     Public Property Formula() As String
         Get
-            Dim x As String = MyFormula
-            Return x
+            Return MyFormula
         End Get
         Set(ByVal value As String)
             MyFormula = value
@@ -64,8 +60,7 @@ Public Class XpressOutput
 
     Public Property Result() As String
         Get
-            Dim x As String = MyResult
-            Return x
+            Return MyResult
         End Get
         Set(ByVal value As String)
             MyResult = value
@@ -74,8 +69,7 @@ Public Class XpressOutput
 
     Public Property FieldType() As XpressOutputTypes
         Get
-            Dim x As XpressOutputTypes = MyFieldType
-            Return x
+            Return MyFieldType
         End Get
         Set(ByVal value As XpressOutputTypes)
             MyFieldType = value
@@ -84,8 +78,7 @@ Public Class XpressOutput
 
     Public Property CurrentValue() As String
         Get
-            Dim x As String = MyCurrentValue
-            Return x
+            Return MyCurrentValue
         End Get
         Set(ByVal value As String)
             MyCurrentValue = value
