@@ -177,9 +177,9 @@ Public Class SWIntegration
     Private Sub InitializeSolidWorksVersionNumber()
         ' A revision "30.1.0" gives major 30 and minor 1. A string without a dot or with
         ' non-numeric parts throws, which makes ConnectToSW return False.
-        Dim temp As String() = mSWApplication.RevisionNumber().Split(New Char() {"."c})
-        mSWVersionMajor = Integer.Parse(temp(0))
-        mSWVersionMinor = Integer.Parse(temp(1))
+        Dim revisionParts As String() = mSWApplication.RevisionNumber().Split(New Char() {"."c})
+        mSWVersionMajor = Integer.Parse(revisionParts(0))
+        mSWVersionMinor = Integer.Parse(revisionParts(1))
         ' A negative minor part is the only condition that sets the debug flag.
         mSWIsDebug = mSWVersionMinor < 0
     End Sub
@@ -360,10 +360,10 @@ Public Class SWIntegration
         End If
         Dim processID = mSWApplication.GetProcessID()
         Dim uid = Guid.NewGuid.ToString("D")
-        Dim processStartInfo = Process.Start(IO.Path.Combine(IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "QuadeFenXpressDT.exe"), uid & " " & processID.ToString)
+        Dim helperProcess = Process.Start(IO.Path.Combine(IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "QuadeFenXpressDT.exe"), uid & " " & processID.ToString)
         ' Waits at most 60000 ms (60 s) for the helper's message loop. On timeout the exception
         ' leaves the cached engine empty, so the next Engine access starts the connection over.
-        If Not processStartInfo.WaitForInputIdle(60000) Then
+        If Not helperProcess.WaitForInputIdle(60000) Then
             Throw New TimeoutException()
         End If
         Threading.Thread.Sleep(500)
