@@ -139,8 +139,8 @@ Public Class SolidWorksHelper
     Dim modelFileNameStartIndex As Integer = fileName.LastIndexOfAny({"\"c, "/"c}) + 1
     Dim modelFileExtensionIndex As Integer = fileName.LastIndexOf("."c)
     ' A file name without a dot counts everything after the last slash or backslash.
-    Dim modelFileName As Integer = (If(modelFileExtensionIndex >= 0, modelFileExtensionIndex, fileName.Length)) - modelFileNameStartIndex
-    Dim nameLength As Integer = dimensionNameLength - (modelFileName + 1)
+    Dim modelFileNameLength As Integer = (If(modelFileExtensionIndex >= 0, modelFileExtensionIndex, fileName.Length)) - modelFileNameStartIndex
+    Dim nameLength As Integer = dimensionNameLength - (modelFileNameLength + 1)
 
     ' A dimension name too short for the cut is returned unchanged.
     If nameLength < 0 Then
