@@ -100,18 +100,18 @@ Friend Class WelcomePage
 
     Public Sub btnCreateModify_Click(sender As Object, e As EventArgs) Handles btnCreateModify.Click
         If ofdOpendatabase.ShowDialog() = DialogResult.OK Then
-            Dim AddinModelName = ofdOpendatabase.FileName
+            Dim DatabaseFileName = ofdOpendatabase.FileName
             'Now we need to create the database if needed
             Dim DatabaseCreatedOrOpened = False
             ' The dialog has CheckFileExists set to False, so it can return a name that does not
             ' exist yet. That name takes the create branch instead of the open branch.
-            If System.IO.File.Exists(AddinModelName) Then
+            If System.IO.File.Exists(DatabaseFileName) Then
                 Try
-                    mTaskPane.Engine.OpenGroup(AddinModelName)
+                    mTaskPane.Engine.OpenGroup(DatabaseFileName)
                     DatabaseCreatedOrOpened = True
                 Catch ex As UnauthorizedAccessException
                     ' The message names the folder holding the file, not the file itself.
-                    GlobalizationHelper.Show(String.Format(Strings.XpressEngine_System_UnauthorizedAccessException, System.IO.Path.GetDirectoryName(AddinModelName)), "QuadeFenXpress", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    GlobalizationHelper.Show(String.Format(Strings.XpressEngine_System_UnauthorizedAccessException, System.IO.Path.GetDirectoryName(DatabaseFileName)), "QuadeFenXpress", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Catch ex As DatabaseVersionException
                     GlobalizationHelper.Show(Strings.XpressEngine_DatabaseVersionException, "QuadeFenXpress", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Catch ex As DatabaseValidationException
@@ -131,10 +131,10 @@ Friend Class WelcomePage
             Else
                 'Create the database
                 Try
-                    mTaskPane.Engine.CreateGroup(AddinModelName)
+                    mTaskPane.Engine.CreateGroup(DatabaseFileName)
                     DatabaseCreatedOrOpened = True
                 Catch ex As UnauthorizedAccessException
-                    GlobalizationHelper.Show(String.Format(Strings.XpressEngine_System_UnauthorizedAccessException, System.IO.Path.GetDirectoryName(AddinModelName)), "QuadeFenXpress", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    GlobalizationHelper.Show(String.Format(Strings.XpressEngine_System_UnauthorizedAccessException, System.IO.Path.GetDirectoryName(DatabaseFileName)), "QuadeFenXpress", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Catch ex As DatabaseVersionException
                     GlobalizationHelper.Show(Strings.XpressEngine_DatabaseVersionException, "QuadeFenXpress", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Catch ex As DatabaseValidationException
@@ -154,17 +154,17 @@ Friend Class WelcomePage
             ' the database that was open, so the pane drops its project and shows no database.
             If DatabaseCreatedOrOpened Then
                 'Set in settings
-                Settings.CurrentInstance.General.LastDatabase = AddinModelName
+                Settings.CurrentInstance.General.LastDatabase = DatabaseFileName
 
                 ' Paths are compared ignoring case because Windows file names are
                 ' case-insensitive. Reopening the database already shown leaves the current
                 ' project state open; any other file closes it first.
-                If Not String.Equals(DatabasePath, AddinModelName, StringComparison.OrdinalIgnoreCase) Then
+                If Not String.Equals(DatabasePath, DatabaseFileName, StringComparison.OrdinalIgnoreCase) Then
                     mTaskPane.CloseProjectState(False)
                 End If
                 ' This must stay after the comparison above, which needs the previous path. The
                 ' setter also updates the name label and shows its panel.
-                DatabasePath = AddinModelName
+                DatabasePath = DatabaseFileName
                 'We now need to set the wizard.
                 mTaskPane.PopulateWelcome()
                 mTaskPane.Wizard.MoveNext()
