@@ -16,7 +16,7 @@ Public Class XpressOutputs
     End Sub
 
     Public Function GetOutputs(Optional ByVal FileNamesOnly As Boolean = False) As XpressOutput()
-        Dim tmp As New ArrayList
+        Dim outputs As New ArrayList
         Dim Query As String
         If FileNamesOnly Then
             ' The project name goes through SqlSafe before it is placed inside the quoted literal.
@@ -61,21 +61,21 @@ Public Class XpressOutputs
                 Catch ex As Exception
                     FieldData.FieldName = ""
                 End Try
-                tmp.Add(FieldData)
+                outputs.Add(FieldData)
             End While
         End Using
         ' No matching rows gives an empty array, never Nothing.
-        If tmp.Count > 0 Then
-            Dim tmp_array(tmp.Count - 1) As XpressOutput
-            tmp.CopyTo(tmp_array)
-            Return tmp_array
+        If outputs.Count > 0 Then
+            Dim outputArray(outputs.Count - 1) As XpressOutput
+            outputs.CopyTo(outputArray)
+            Return outputArray
         Else
             Return {}
         End If
     End Function
 
     Public Function GetOutputAlias() As XpressOutput()
-        Dim tmp As New ArrayList
+        Dim outputs As New ArrayList
         Dim Query As String
         Query = "SELECT * FROM [OutputData] WHERE [Project] = '" & DatabaseUtil.SqlSafe(MyAssemblyName) & "'"
         Using reader As IDataReader = mgroup.DbGetReader(Query)
@@ -119,14 +119,14 @@ Public Class XpressOutputs
                     Catch ex As Exception
                         FieldData.FieldName = ""
                     End Try
-                    tmp.Add(FieldData)
+                    outputs.Add(FieldData)
                 End If
             End While
         End Using
-        If tmp.Count > 0 Then
-            Dim tmp_array(tmp.Count - 1) As XpressOutput
-            tmp.CopyTo(tmp_array)
-            Return tmp_array
+        If outputs.Count > 0 Then
+            Dim outputArray(outputs.Count - 1) As XpressOutput
+            outputs.CopyTo(outputArray)
+            Return outputArray
         Else
             Return {}
         End If
