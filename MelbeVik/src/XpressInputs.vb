@@ -68,10 +68,9 @@ Public Class XpressInputs
             Helpers.Data.DatabaseUtil.SqlSafe(mProjectName),
             Helpers.Data.DatabaseUtil.SqlSafe(OldName)
             )
-        ' This is a row count, not an ID. Any match with OldName updates that row, and zero
-        ' matches insert a new row.
-        Dim ExistingID As Integer = mGroup.DbGetValue(Of Integer)(Query, 0)
-        If ExistingID > 0 Then
+        ' Any match with OldName updates that row, and zero matches insert a new row.
+        Dim ExistingCount As Integer = mGroup.DbGetValue(Of Integer)(Query, 0)
+        If ExistingCount > 0 Then
             'update
             Dim UpdateQuery As New Helpers.Data.UpdateQuery()
             UpdateQuery.Where.AddCondition("AssemblyName", Helpers.Data.DatabaseUtil.SqlSafe(mProjectName))
