@@ -1,5 +1,5 @@
 ''' <summary>
-''' J4-J8: projects and capture, through the Projects and Capture pages as the task pane joins them,
+''' Projects and capture, through the Projects and Capture pages as the task pane joins them,
 ''' on the host stand-in with the sample assembly Frame (Plate, Pin).
 ''' </summary>
 Public Class CaptureTests
@@ -116,7 +116,7 @@ Public Class CaptureTests
             Assert.Equal(1, Rows(f, "tab_PartParams", "[PrettyName] = 'Joints' AND [Parameter] = 'Mates' AND [ParameterType] = 'Feature'"))
 
             ' A captured dimension the model lacks is shown red; picking another in the host fixes it.
-            f.Pane.Engine.Group.AddDimension(f.Pane.Engine.Group.GetDrivePart("Frame", 0), "Old", "D9@Sketch9")
+            f.Pane.Engine.Group.AddDimension(f.Pane.Engine.Group.GetDrivePart("Frame", DrivePart.OpenStyle.None), "Old", "D9@Sketch9")
             Dim c = Page(Of CapturePage)(f.Pane.mCaptureGroup)
             c.SectionContainer.SelectedGroup = c.SectionContainer.Groups("DimensionsAndFeatures")
             c.ReloadSolidWorksState(False)

@@ -1,5 +1,5 @@
 ''' <summary>
-''' J20: the engine in its own process, QuadeFenXpressDT "&lt;uid&gt; &lt;hostPid&gt;", reached at
+''' The engine in its own process, QuadeFenXpressDT "&lt;uid&gt; &lt;hostPid&gt;", reached at
 ''' ipc://&lt;uid&gt;/Thunk as SWIntegration.ConnectEngine64 does (ensureSecurity False, the form Mono takes).
 ''' </summary>
 Public Class EngineProcessTests

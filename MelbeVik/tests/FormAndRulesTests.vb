@@ -1,5 +1,5 @@
 ''' <summary>
-''' J9-J14: the form and the rules of a project made from the open Frame assembly on the Projects
+''' The form and the rules of a project made from the open Frame assembly on the Projects
 ''' page, through the pages as the pane joins them. Its captured items are added through Group, as
 ''' the capture page stores them.
 ''' </summary>

@@ -29,7 +29,7 @@ Public Class PaneFixture
 
     Public Function Open(model As String) As ModelDoc2
         Dim errors, warnings As Integer
-        Return App.OpenDoc6(Path.Combine(Folder, model), 0, 1, "", errors, warnings)
+        Return App.OpenDoc6(Path.Combine(Folder, model), 0, swOpenDocOptions_e.swOpenDocOptions_Silent, "", errors, warnings)
     End Function
 
     Friend ReadOnly Property Pane As SWTaskPane

@@ -1,5 +1,5 @@
 ''' <summary>
-''' J0-J3, J18, J19: the task pane's command bar, Welcome and its databases, Close, Help, and the
+''' The task pane's command bar, Welcome and its databases, Close, Help, and the
 ''' pane following the host's documents, through the pane as SWIntegration builds it.
 ''' </summary>
 Public Class PaneTests
@@ -179,7 +179,7 @@ Public Class PaneTests
             Dim errors As Integer
             f.App.ActivateDoc2("Frame.sldasm", True, errors)
             Assert.Equal(Path.Combine(f.Folder, "Frame.sldasm"), f.Pane.mModelOpenFileName)
-            Dim bracket = f.App.NewDocument(1)
+            Dim bracket = f.App.NewDocument(swDocumentTypes_e.swDocPART)
             Assert.Equal("", f.Pane.mModelOpenFileName)
             Dim warnings As Integer
             bracket.SaveAs4(Path.Combine(f.Folder, "Bracket.sldprt"), 0, 0, errors, warnings)

@@ -1,5 +1,5 @@
 ''' <summary>
-''' J15-J17: a project captured from the sample assembly is run from the run pages, its models are
+''' A project captured from the sample assembly is run from the run pages, its models are
 ''' generated on the host stand-in, and the report is shown.
 ''' </summary>
 Public Class RunTests

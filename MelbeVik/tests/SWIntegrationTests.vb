@@ -1,5 +1,5 @@
 ''' <summary>
-''' J0: the add-in loaded into the host stand-in as the host program loads it.
+''' The add-in loaded into the host stand-in as the host program loads it.
 ''' </summary>
 Public Class SWIntegrationTests
 
@@ -10,7 +10,7 @@ Public Class SWIntegrationTests
         Assert.True(addin.ConnectToSW(app, 1))
         ' The entry is there with no document, then for a part, an assembly and a drawing.
         Dim entry As String = Assert.Single(app.GetMenuItems())
-        For Each docType In {1, 2, 3}
+        For Each docType In {swDocumentTypes_e.swDocPART, swDocumentTypes_e.swDocASSEMBLY, swDocumentTypes_e.swDocDRAWING}
             app.NewDocument(docType)
             Assert.Equal(entry, Assert.Single(app.GetMenuItems()))
         Next
