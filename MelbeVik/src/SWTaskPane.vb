@@ -673,7 +673,7 @@ Partial Public Class SWTaskPane
         If Not mSWModel Is Nothing Then
             ' Only type 1 (swDocPART) is treated as a part. Every other document type goes to the
             ' assembly branch.
-            If mSWModel.GetType = 1 Then
+            If mSWModel.GetType = swDocumentTypes_e.swDocPART Then
                 mSWPart = mSWModel       ' Part
                 mIsAssembly = False
             Else

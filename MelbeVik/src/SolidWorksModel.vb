@@ -365,7 +365,7 @@ Partial Public Class SolidWorksModel
 
         Try
 
-            MyModelDoc.SaveAs4(WhichFileName, 0, 1, Errors, Warnings)
+            MyModelDoc.SaveAs4(WhichFileName, 0, swSaveAsOptions_e.swSaveAsOptions_Silent, Errors, Warnings)
 
             If Not MyReport Is Nothing Then
 
