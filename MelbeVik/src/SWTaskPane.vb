@@ -1094,10 +1094,10 @@ Partial Public Class SWTaskPane
             mModelGeneration.GenerateModelNow(NewDrivePart.AssemblyType, NewDrivePart, Me.Engine, ReportWriter, True, True)
         End If
         Me.mReportStep.GetStep(True).ReportDetails = ReportWriter
-        Dim Dradefaults As XpressInput()
+        Dim RunningProjectInputs As XpressInput()
 
-        Dradefaults = Me.Engine.Group(mRunningProject).GetInputs(True)
-        For Each Item As XpressInput In Dradefaults
+        RunningProjectInputs = Me.Engine.Group(mRunningProject).GetInputs(True)
+        For Each Item As XpressInput In RunningProjectInputs
             For Each Results As InputControl.Results In inputResults
                 If Item.InputName = Results.Name Then
                     Item.CurrentValue = Results.Value
