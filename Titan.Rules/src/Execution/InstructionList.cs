@@ -671,7 +671,7 @@ namespace Titan.Rules.Execution {
 							// True when exactly one operand is a date; then the numeric result is
 							// turned back into a date. Two dates give a plain number, the
 							// difference between them.
-							var rhsIsDate = topType == ValueType.DateTime && rhsType != ValueType.DateTime || rhsType == ValueType.DateTime && topType != ValueType.DateTime;
+							var onlyOneIsDate = topType == ValueType.DateTime && rhsType != ValueType.DateTime || rhsType == ValueType.DateTime && topType != ValueType.DateTime;
 
 							// A failed conversion pushes ConvertFailed on top of the left operand;
 							// the error handler after the switch pops it, and any catch unwinds
@@ -687,7 +687,7 @@ namespace Titan.Rules.Execution {
 							}
 
 							top.Assign( top.GetNumber() + rhs.GetNumber() );
-							if ( !rhsIsDate ) {
+							if ( !onlyOneIsDate ) {
 								continue;
 							}
 
@@ -701,7 +701,7 @@ namespace Titan.Rules.Execution {
 
 							var rhsType = rhs.GetValueType();
 							var topType = top.GetValueType();
-							var rhsIsDate = topType == ValueType.DateTime && rhsType != ValueType.DateTime || rhsType == ValueType.DateTime && topType != ValueType.DateTime;
+							var onlyOneIsDate = topType == ValueType.DateTime && rhsType != ValueType.DateTime || rhsType == ValueType.DateTime && topType != ValueType.DateTime;
 
 							if ( !top.TryConvertToNumber( engine.Culture ) ) {
 								stack.Push( new Value( ErrorType.ConvertFailed ) );
@@ -714,7 +714,7 @@ namespace Titan.Rules.Execution {
 							}
 
 							top.Assign( top.GetNumber() - rhs.GetNumber() );
-							if ( !rhsIsDate ) {
+							if ( !onlyOneIsDate ) {
 								continue;
 							}
 
@@ -766,7 +766,7 @@ namespace Titan.Rules.Execution {
 							// When the types cannot be reconciled, values of different kinds are
 							// never equal.
 							if ( !InstructionList.TryCoerce( engine.Culture , top , rhs ) ) {
-								top.Assign( (bool) false );
+								top.Assign( false );
 								continue;
 							}
 
@@ -786,7 +786,7 @@ namespace Titan.Rules.Execution {
 							var rhs = stack.Pop();
 							var top = stack.Peek();
 							if ( !InstructionList.TryCoerce( engine.Culture , top , rhs ) ) {
-								top.Assign( (bool) true );
+								top.Assign( true );
 								continue;
 							}
 
