@@ -180,8 +180,7 @@ public static class MathFunctions
             // The first element is compared with itself, which leaves it unchanged.
             foreach (var value in values)
             {
-                var d = (double)value;
-                min = Min(min, d);
+                min = Min(min, value);
             }
         }
         return min;
@@ -216,8 +215,7 @@ public static class MathFunctions
             max = values[0];
             foreach (var value in values)
             {
-                var d = (double)value;
-                max = Max(max, d);
+                max = Max(max, value);
             }
         }
         return max;
@@ -439,16 +437,14 @@ public static class MathFunctions
 
     public static bool IsOdd(double value)
     {
-        var iValue = value;
         // The int cast truncates, so 3.7 counts as odd; values beyond int range give an
         // unspecified cast result.
-        return (int)iValue % 2 != 0;
+        return (int)value % 2 != 0;
     }
 
     public static bool IsEven(double value)
     {
-        var iValue = value;
-        return (int)iValue % 2 == 0;
+        return (int)value % 2 == 0;
     }
 
     public static double Exp(double value)
@@ -513,8 +509,7 @@ public static class MathFunctions
 
         foreach (var value in values)
         {
-            var d = (double)value;
-            result *= d;
+            result *= value;
         }
 
         return result;
@@ -526,8 +521,7 @@ public static class MathFunctions
 
         foreach (var value in values)
         {
-            var d = (double)value;
-            result += d;
+            result += value;
         }
 
         return result;
