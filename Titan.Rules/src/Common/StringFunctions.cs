@@ -219,10 +219,10 @@ namespace Titan.Rules.Common
                     // Automation date serial. Any other string is returned unchanged.
                     if (!DateTime.TryParse((string)value, out date))
                     {
-                        double randomValue = 0;
-                        if (double.TryParse((string)value, out randomValue))
+                        double oaDate = 0;
+                        if (double.TryParse((string)value, out oaDate))
                         {
-                            date = DateTime.FromOADate(randomValue);
+                            date = DateTime.FromOADate(oaDate);
                         }
                         else
                         {
@@ -565,9 +565,7 @@ namespace Titan.Rules.Common
                 charCount = oldText.Length - startIndex;
             }
             var end = (int)(startIndex + charCount);
-            var retval = oldText.Substring(0, (int)startIndex) + newText + (end >= oldText.Length ? string.Empty : oldText.Substring(end));
-
-            return retval;
+            return oldText.Substring(0, (int)startIndex) + newText + (end >= oldText.Length ? string.Empty : oldText.Substring(end));
         }
 
         /// <summary>
@@ -965,21 +963,21 @@ namespace Titan.Rules.Common
             if (!email.Contains('@') || !email.Contains('.'))
                 return false;
 
-            // Splits at the last '@'. The variable end holds the part before it, and beginning
+            // Splits at the last '@'. The variable localPart holds the part before it, and domain
             // holds the part after it.
             int lastIndex = email.LastIndexOf('@');
 
-            string end = email.Substring(0, lastIndex);
-            string beginning = email.Substring(lastIndex + 1);
+            string localPart = email.Substring(0, lastIndex);
+            string domain = email.Substring(lastIndex + 1);
 
             //64 is the maximum length of the local part of the email address.
-            if (end.Length > 64)
+            if (localPart.Length > 64)
                 return false;
 
             //The first and the last character cannot be a dot
-            if (end.StartsWith("."))
+            if (localPart.StartsWith("."))
                 return false;
-            if (end.EndsWith("."))
+            if (localPart.EndsWith("."))
                 return false;
 
             // The part before the '@' must not contain any of these characters, and must not
@@ -987,16 +985,16 @@ namespace Titan.Rules.Common
             string[] invalidCharacters = { "..", "@", "(", ")", "[", "]", "\\", ";", ":", ",", "<", ">" };
             foreach (string character in invalidCharacters)
             {
-                if (end.Contains(character))
+                if (localPart.Contains(character))
                     return false;
             }
 
             //Make sure the dot exists in the second half
-            if (!beginning.Contains('.'))
+            if (!domain.Contains('.'))
                 return false;
 
-            string[] timeForSplit = beginning.Split('.');
-            foreach (string item in timeForSplit)
+            string[] domainLabels = domain.Split('.');
+            foreach (string item in domainLabels)
             {
                 if (item.Length == 0)
                     return false;
@@ -1011,8 +1009,7 @@ namespace Titan.Rules.Common
         {
             // The pattern is compiled on every call, and matching is case-sensitive unless the
             // pattern sets an option.
-            Regex pattrn = new Regex(pattern);
-            return pattrn.IsMatch(input);
+            return new Regex(pattern).IsMatch(input);
         }
 
         /// <summary>
@@ -1084,7 +1081,7 @@ namespace Titan.Rules.Common
         /// <returns>The new line string.</returns>
         public static string NewLine()
         {
-            return Environment.NewLine.ToString();
+            return Environment.NewLine;
         }
 
         public static string Rept(string text, double numberTimes)
@@ -1545,9 +1542,7 @@ namespace Titan.Rules.Common
             {
                 // Works out as round(decimalNumber * multiQuotent), the numerator nearest to the
                 // value for this denominator.
-                double tempNumer = (int)(Math.Round((decimalNumber * (multiQuotent / deno)) * deno));
-
-                numerator = tempNumer;
+                numerator = (int)(Math.Round((decimalNumber * (multiQuotent / deno)) * deno));
 
                 denominator = multiQuotent;
 
@@ -1759,16 +1754,16 @@ namespace Titan.Rules.Common
         /// </summary>
         private static string ExtractFileNameWithoutExtension(string fileName)
         {
-            string ext = "";
+            string name = "";
 
             foreach (var c in fileName)
             {
                 if (c == '.')
                 {
-                    return ext;
+                    return name;
                 }
 
-                ext += c;
+                name += c;
             }
             return null;
         }
