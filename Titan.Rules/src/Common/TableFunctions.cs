@@ -351,7 +351,7 @@ namespace Titan.Rules.Common
 		private object VLookupString(string lookupValueNative, DataTable table, int lookupColumnIndex, int actualColumnIndex, bool closestMatch)
 		{
 			DataRow closest = null;
-			int trailingWhitespaceDiff = 0;
+			int matchedPrefixLength = 0;
 			int characterDiff = int.MaxValue;
 
 			// Loop through the target DataTable's rows
@@ -399,12 +399,12 @@ namespace Titan.Rules.Common
 
 					// For the lookup "CAT", "CAR" (prefix 2, gap 2) beats "CUP" (prefix 1). "CAB"
 					// also has prefix 2 but a gap of 18, so it loses to "CAR".
-					if ((i > trailingWhitespaceDiff) || 
-						((i == trailingWhitespaceDiff) && (ch < characterDiff)))
+					if ((i > matchedPrefixLength) || 
+						((i == matchedPrefixLength) && (ch < characterDiff)))
 					{
 						// Currently closest
 						closest = row;
-						trailingWhitespaceDiff = i;
+						matchedPrefixLength = i;
 						characterDiff = ch;
 					}
 				}
@@ -944,8 +944,7 @@ namespace Titan.Rules.Common
 
 			// Lookup the value in the appropriate DataTable
 			int colIndex = (int)Math.Truncate(columnIndex) - 1;
-			// Despite its name, this holds the 0-based row index.
-			int lookupColumnIndex = (int)Math.Truncate(rowIndex) - 1;
+			int rowIdx = (int)Math.Truncate(rowIndex) - 1;
 			DataTable table = mManager.GetTable(tableName);
 			if (table == null)
 			{
@@ -961,13 +960,13 @@ namespace Titan.Rules.Common
 			}
 
 			// Verify that the row index is valid
-			if (lookupColumnIndex < 0 || lookupColumnIndex >= table.Rows.Count || table.Rows.Count == 0)
+			if (rowIdx < 0 || rowIdx >= table.Rows.Count || table.Rows.Count == 0)
 			{
 				// Error: Invalid row index
 				return string.Empty;
 			}
 
-			DataRow row = table.Rows[lookupColumnIndex];
+			DataRow row = table.Rows[rowIdx];
 			if (row == null)
 			{
 				// Error: Row is invalid for some reason
