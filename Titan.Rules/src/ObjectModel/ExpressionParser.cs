@@ -786,16 +786,16 @@ namespace Titan.Rules.ObjectModel
                             {
                                 // For too few arguments the error covers the IF name. For too many
                                 // it covers the fourth argument.
-                                int _errStart = lvl5_funIf.StartIndex, _errLength = lvl5_funIf.EndIndex;
+                                int _errStart = lvl5_funIf.StartIndex, _errEnd = lvl5_funIf.EndIndex;
 
                                 if (lvl5_funIf_argumentsTmp.Length > 3)
                                 {
                                     NodeBase _temp = lvl5_funIf_argumentsTmp[3];
                                     _errStart = _temp.StartIndex;
-                                    _errLength = _temp.EndIndex;
+                                    _errEnd = _temp.EndIndex;
                                 }
 
-                                parseContext.Errors.Add(new ExpressionError(ExpressionErrorType.SyntaxError, _errStart, _errLength));
+                                parseContext.Errors.Add(new ExpressionError(ExpressionErrorType.SyntaxError, _errStart, _errEnd));
                                 return ParseResultOuter.Fail;
                             }
 
@@ -1194,8 +1194,8 @@ namespace Titan.Rules.ObjectModel
 
                 #endregion
                 
-                #region ListNumber
-                case ExpressionTokenType.ListNumber:
+                #region LitNumber
+                case ExpressionTokenType.LitNumber:
                     LiteralNumber lvl5_num = new LiteralNumber();
                     // The value has already been parsed with the rule's culture by the tokenizer.
                     lvl5_num.Value = parseContext.TokenStream.GetDouble();
@@ -1820,7 +1820,7 @@ namespace Titan.Rules.ObjectModel
                     // token, which the parser reports as an unexpected token.
                     if (GlobalizationUtil.TryParse(tmpDouble, mCulture, out dblD))
                     {
-                        mCurrentType = ExpressionTokenType.ListNumber;
+                        mCurrentType = ExpressionTokenType.LitNumber;
                         mCurrentDouble = dblD;
                         mCurrentStart = start;
                         mCurrentEnd = this.mIndex;
@@ -2026,7 +2026,7 @@ namespace Titan.Rules.ObjectModel
             OpCmpIsLesser,
             OpCmpIsLesserOrEqual,
             LitString,
-            ListNumber,
+            LitNumber,
             LitBoolean,
             NmFuncName,
             NmRefName,
