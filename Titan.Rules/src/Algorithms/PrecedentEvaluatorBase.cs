@@ -10,8 +10,8 @@ namespace Titan.Rules.Algorithms;
 /// Each node has a property called 'Precedents' which is a collection of precedent nodes.
 /// When identities are used, all evaluated nodes must have unique identities. No node will 
 /// be evaluated with the same identity. If a node is a precedent of the other, then the 
-/// precedent is evaluated first. Results are returned in the opposite order. The last node
-/// that has been evaluated will be the first in the result. Results are unique. Precedents
+/// precedent is evaluated first, and results are returned in that order, so a precedent comes
+/// before the nodes that depend on it. Results are unique. Precedents
 /// will be evaluated only once, even if a precedent has multiple precedents. This type
 /// implements the algorithm in a non-recursive way, and thus avoiding stack overflow 
 /// problems. Implementations must provide the identity mechanism and getters for precedent
