@@ -85,15 +85,15 @@ Namespace Framework
             '/// </summary>
             Public Custom Event IsValidChanged As EventHandler
                 AddHandler(ByVal value As EventHandler)
-                    ' This event's handlers live under sIsVisibleChangedKey. Add, remove and raise
+                    ' This event's handlers live under sIsValidChangedKey. Add, remove and raise
                     ' must all use that same key.
-                    mEvents.AddHandler(sIsVisibleChangedKey, value)
+                    mEvents.AddHandler(sIsValidChangedKey, value)
                 End AddHandler
                 RemoveHandler(ByVal value As EventHandler)
-                    mEvents.RemoveHandler(sIsVisibleChangedKey, value)
+                    mEvents.RemoveHandler(sIsValidChangedKey, value)
                 End RemoveHandler
                 RaiseEvent(ByVal sender As Object, ByVal e As System.EventArgs)
-                    SafeRaiseEventHandler(sIsVisibleChangedKey, sender, e)
+                    SafeRaiseEventHandler(sIsValidChangedKey, sender, e)
                 End RaiseEvent
             End Event
 
@@ -289,7 +289,7 @@ Namespace Framework
             Private Shared sInvokingKey As Object = New Object
             Private Shared sIsAvailableChangedKey As Object = New Object
             Private Shared sIsEnabledChangedKey As Object = New Object
-            Private Shared sIsVisibleChangedKey As Object = New Object
+            Private Shared sIsValidChangedKey As Object = New Object
 
         End Class
 
