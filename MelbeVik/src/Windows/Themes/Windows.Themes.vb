@@ -143,7 +143,7 @@ Namespace Windows.Themes
       Dim hr As Integer = DrawThemeBackground(ptrThemeHandle, hDc, PartId, StateId, AcRect, AcRect)
       g.ReleaseHdc(hDc)
 
-      If hr = 0 Then Return True Else Return False
+      If hr = S_OK Then Return True Else Return False
 
     End Function
 
@@ -165,7 +165,7 @@ Namespace Windows.Themes
       Dim hr As Integer = DrawThemeBackground(ptrThemeHandle, hDc, PartId, StateId, AcRect, AcRect)
       g.ReleaseHdc(hDc)
 
-      If hr = 0 Then Return True Else Return False
+      If hr = S_OK Then Return True Else Return False
 
     End Function
     Public Function DrawBackground(ByVal PartId As Integer, ByVal StateId As Integer) As Boolean
@@ -184,7 +184,7 @@ Namespace Windows.Themes
       Dim hr As Integer = DrawThemeEdge(ptrThemeHandle, hDc, PartId, StateId, AcRect, EdgeStyle.SunkenOuter Or EdgeStyle.SunkenInner, EdgeFlags.BF_FLAT Or EdgeFlags.BF_BOTTOMLEFT Or EdgeFlags.BF_BOTTOMRIGHT Or EdgeFlags.BF_RECT Or EdgeFlags.BF_TOPLEFT Or EdgeFlags.BF_TOPRIGHT, IntPtr.Zero)
       g.ReleaseHdc(hDc)
 
-      If hr = 0 Then Return True Else Return False
+      If hr = S_OK Then Return True Else Return False
     End Function
     Public Function DrawBorder(ByVal PartId As Integer, ByVal StateId As Integer, ByVal Rectangle As Drawing.Rectangle) As Boolean
       Return DrawBorder(PartId, StateId, Rectangle, objControl.CreateGraphics())
