@@ -124,14 +124,14 @@ Public Class Group
   ''' <summary>
   ''' Add a drive part to the Group database and returns an intiated DrivePart object.
   ''' </summary>
-  ''' <param name="AssemblyName">String</param>
   ''' <param name="AssemblyFileName">String</param>
+  ''' <param name="AssemblyName">String</param>
   ''' <returns>Returns a <see cref="DrivePart">'DrivePart' object</see></returns>
   ''' <remarks>If the part already exists, it will return nothing.</remarks>
-  Public Function AddDrivePart(ByVal AssemblyName As String, ByVal AssemblyFileName As String) As DrivePart
-    ' The new part is put into the PartInfo cache under the AssemblyName argument.
-    Dim newDP As DrivePart = Me.PartInfo.Add(AssemblyName, AssemblyFileName, 0)
-    Me.PartInfo.UpDateDrivePart(AssemblyName, newDP)
+  Public Function AddDrivePart(ByVal AssemblyFileName As String, ByVal AssemblyName As String) As DrivePart
+    ' The new part is put into the PartInfo cache under the AssemblyFileName argument.
+    Dim newDP As DrivePart = Me.PartInfo.Add(AssemblyFileName, AssemblyName, 0)
+    Me.PartInfo.UpDateDrivePart(AssemblyFileName, newDP)
     Return newDP
   End Function
   ''' <summary>
