@@ -147,27 +147,20 @@ Namespace PartInformation
         End Function
         Public Function GetAssemblyTypeFromPath(ByVal FileNameIn As String) As String
 
-            Dim strAssemblyType As String
-
             ' The match is on the exact clone file name. The result is String.Empty when it is not
             ' a known clone.
-            strAssemblyType = objGroup.DbGetValue(Of String)("SELECT [AssemblyType] FROM [CloneList] WHERE [CloneFileName] = '" & DatabaseUtil.SqlSafe(FileNameIn) & "'", String.Empty)
-            Return strAssemblyType
+            Return objGroup.DbGetValue(Of String)("SELECT [AssemblyType] FROM [CloneList] WHERE [CloneFileName] = '" & DatabaseUtil.SqlSafe(FileNameIn) & "'", String.Empty)
 
         End Function
         Public Function GetChangeSuffixFromPath(ByVal FileNameIn As String) As String
 
-            Dim strChangeSuffix As String
-
-            strChangeSuffix = objGroup.DbGetValue(Of String)("SELECT [ChangeSuffix] FROM [CloneList] WHERE [CloneFileName] = '" & DatabaseUtil.SqlSafe(FileNameIn) & "'", String.Empty)
-            Return strChangeSuffix
+            Return objGroup.DbGetValue(Of String)("SELECT [ChangeSuffix] FROM [CloneList] WHERE [CloneFileName] = '" & DatabaseUtil.SqlSafe(FileNameIn) & "'", String.Empty)
 
         End Function
 
         Public ReadOnly Property AssemblyType() As String
             Get
-                Dim f As String = mAssemblyType
-                Return f
+                Return mAssemblyType
             End Get
         End Property
 
@@ -247,8 +240,7 @@ Namespace PartInformation
 
         Public Property CurrentNumber() As String
             Get
-                Dim f As String = mstrCurrentNumber
-                Return f
+                Return mstrCurrentNumber
             End Get
             Set(ByVal Value As String)
                 mstrCurrentNumber = Value
@@ -607,10 +599,8 @@ Namespace PartInformation
             End Set
         End Property
         Public Shared Function GetCloneFileName(ByVal Database As Group, ByVal AssemblyType As String, ByVal CloneName As String) As String
-            Dim strCloneFileName As String
             ' The result is an empty string when the type has no clone with this suffix.
-            strCloneFileName = Database.DbGetValue(Of String)("SELECT [CloneFileName] FROM [CloneList] WHERE [AssemblyType] = '" & DatabaseUtil.SqlSafe(AssemblyType) & "' AND [ChangeSuffix] = '" & DatabaseUtil.SqlSafe(CloneName) & "'", "")
-            Return strCloneFileName
+            Return Database.DbGetValue(Of String)("SELECT [CloneFileName] FROM [CloneList] WHERE [AssemblyType] = '" & DatabaseUtil.SqlSafe(AssemblyType) & "' AND [ChangeSuffix] = '" & DatabaseUtil.SqlSafe(CloneName) & "'", "")
 
         End Function
         ''' <summary>
@@ -618,9 +608,7 @@ Namespace PartInformation
         ''' property.
         ''' </summary>
         Public Function GetCloneID(ByVal CloneName As String) As Integer
-            Dim lngCloneID As Integer
-            lngCloneID = objGroup.DbGetValue(Of Integer)("SELECT [CloneListID] FROM [CloneList] WHERE [AssemblyType] = '" & DatabaseUtil.SqlSafe(mAssemblyType) & "' AND [ChangeSuffix] = '" & DatabaseUtil.SqlSafe(CloneName) & "'", 0)
-            Return lngCloneID
+            Return objGroup.DbGetValue(Of Integer)("SELECT [CloneListID] FROM [CloneList] WHERE [AssemblyType] = '" & DatabaseUtil.SqlSafe(mAssemblyType) & "' AND [ChangeSuffix] = '" & DatabaseUtil.SqlSafe(CloneName) & "'", 0)
         End Function
         ''' <summary>
         ''' The value is set only by Clone, which copies it from the source object.
