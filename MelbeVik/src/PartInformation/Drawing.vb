@@ -197,9 +197,9 @@ Namespace PartInformation
             Get
                 ' Returns the first drawing with an equal DrawingFileName; later duplicates are
                 ' never reached.
-                For Each rule As DriveDrawing In Me
-                    If rule.DrawingFileName = FileName Then
-                        Return rule
+                For Each drawing As DriveDrawing In Me
+                    If drawing.DrawingFileName = FileName Then
+                        Return drawing
                     End If
                 Next
                 ' return nothing if never found
@@ -271,8 +271,7 @@ Namespace PartInformation
             sql = "SELECT [QuadeFenDrawingsID] FROM [QuadeFenDrawings] WHERE [DrawingFileName] = '" & DatabaseUtil.SqlSafe(DrawingFileName) & "'"
             Dim IDNumber As Long
             Using dr As IDataReader = mDatabase.DbGetReader(sql)
-                Dim readerInstance As IDataReader = dr
-                Do While readerInstance.Read()
+                Do While dr.Read()
                     IDNumber = DInt(dr("QuadeFenDrawingsID"))
                 Loop
             End Using
@@ -298,8 +297,7 @@ Namespace PartInformation
 
             Using dr As IDataReader = mDatabase.DbGetReader(sql)
 
-                Dim readerInstance As IDataReader = dr
-                Do While readerInstance.Read()
+                Do While dr.Read()
 
                     Dim drawing As New DriveDrawing
 
@@ -350,8 +348,7 @@ Namespace PartInformation
 
             Using dr As IDataReader = mDatabase.DbGetReader("SELECT [DrawingFileName], [QuadeFenDrawingsID] FROM [QuadeFenDrawings] WHERE [AssemblyType] = '" & DatabaseUtil.SqlSafe(MyAssemblyName) & "'")
 
-                Dim readerInstance As IDataReader = dr
-                Do While readerInstance.Read()
+                Do While dr.Read()
                     ' Each database row is assumed missing until a listed drawing with the same
                     ' file name is found, and the flag is reset for every row.
                     MissingFromList = True

@@ -71,8 +71,7 @@ Namespace PartInformation
             ' come from GetCustomPropValues.
             Dim sql As String = "SELECT [PrettyName] FROM [tab_PartParams] WHERE [ComponentName] = '" & DatabaseUtil.SqlSafe(MyAssemblyName) & "' AND [ParameterType] = 'Custom'"
             Using dr As IDataReader = MyDatabase.DbGetReader(sql)
-                Dim readerInstance As IDataReader = dr
-                Do While readerInstance.Read()
+                Do While dr.Read()
                     Dim prop As New DriveCustomProp()
                     prop.Name = DStr(dr("PrettyName"))
                     ret.Add(prop)
@@ -93,16 +92,15 @@ Namespace PartInformation
 
             Dim sql As String = Group.DbBuildQuery(SQL_GET_CLONE_CUSTOMPROPS, CloneListID)
 
-            Using getHcl As IDataReader = MyDatabase.DbGetReader(sql)
+            Using dr As IDataReader = MyDatabase.DbGetReader(sql)
 
-                Dim customPropInstance As IDataReader = getHcl
-                Do While customPropInstance.Read
-                    Dim hcl As New DriveCustomProp()
+                Do While dr.Read
+                    Dim prop As New DriveCustomProp()
 
-                    hcl.Name = DStr(getHcl("PrettyName"))
-                    hcl.Value = DStr(getHcl("Value"))
+                    prop.Name = DStr(dr("PrettyName"))
+                    prop.Value = DStr(dr("Value"))
 
-                    ret.Add(hcl)
+                    ret.Add(prop)
                 Loop
 
             End Using

@@ -84,12 +84,11 @@ Namespace PartInformation
             Dim sql As String = "SELECT * FROM [tab_PartParams] WHERE [ComponentName] = '" & DatabaseUtil.SqlSafe(MyAssemblyName) & "' AND ([ParameterType] = 'Input' OR [ParameterType] = 'Input With Bilateral Tolerance')"
 
             Using dr As IDataReader = MyDatabase.DbGetReader(sql)
-                Dim readerInstance As IDataReader = dr
-                Do While readerInstance.Read()
-                    Dim dim1 As New DriveDimension()
-                    dim1.PrettyName = DStr(dr("PrettyName"))
-                    dim1.ParameterName = DStr(dr("Parameter"))
-                    ret.Add(dim1)
+                Do While dr.Read()
+                    Dim dimension As New DriveDimension()
+                    dimension.PrettyName = DStr(dr("PrettyName"))
+                    dimension.ParameterName = DStr(dr("Parameter"))
+                    ret.Add(dimension)
                 Loop
             End Using
 
@@ -111,11 +110,10 @@ Namespace PartInformation
 
             Using CloneLists As IDataReader = MyDatabase.DbGetReader(sql)
 
-                Dim readerInstance As IDataReader = CloneLists
-                Do While readerInstance.Read
-                    Dim hcl As New DriveDimension()
+                Do While CloneLists.Read
+                    Dim dimension As New DriveDimension()
 
-                    hcl.PrettyName = DStr(CloneLists("PrettyName"))
+                    dimension.PrettyName = DStr(CloneLists("PrettyName"))
 
                     ParamName = DStr(CloneLists("Parameter"))
 
@@ -148,10 +146,10 @@ Namespace PartInformation
 
                     Dim NewParamName As String = ParamNameBase & NewParamNameComp
 
-                    hcl.ParameterName = NewParamName
+                    dimension.ParameterName = NewParamName
                     ' CurrentValue holds the value stored for this clone list, as text.
-                    hcl.CurrentValue = DStr(CloneLists("Value"))
-                    ret.Add(hcl)
+                    dimension.CurrentValue = DStr(CloneLists("Value"))
+                    ret.Add(dimension)
                 Loop
 
             End Using
