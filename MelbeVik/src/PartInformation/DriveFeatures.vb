@@ -28,7 +28,7 @@ Public Class DriveFeatures : Inherits MarshalByRefObject
         MyDatabase = database
     End Sub
 
-    Private mFearures As DriveFeatureCollection
+    Private mFeatures As DriveFeatureCollection
     ''' <summary>
     ''' Reads the database only when Refresh is True. Otherwise it returns the cached list, or an
     ''' empty collection, and never returns Nothing.
@@ -36,12 +36,12 @@ Public Class DriveFeatures : Inherits MarshalByRefObject
     Default Public ReadOnly Property Features(ByVal Refresh As Boolean) As DriveFeatureCollection
         Get
             If Refresh Then
-                mFearures = GetFeatures()
+                mFeatures = GetFeatures()
             End If
-            If mFearures Is Nothing Then
-                mFearures = New DriveFeatureCollection
+            If mFeatures Is Nothing Then
+                mFeatures = New DriveFeatureCollection
             End If
-            Return mFearures
+            Return mFeatures
         End Get
     End Property
     ''' <summary>

@@ -125,9 +125,9 @@ Public Class DriveParentCollection : Inherits ReadOnlyCollectionBase
         Return InnerList.Add(DriveInstance)
     End Function
     Public Function [Add](ByVal Parentname As String) As Integer
-        Dim values As New DriveParent
-        values.AssemblyType = Parentname
-        Return InnerList.Add(values)
+        Dim newParent As New DriveParent
+        newParent.AssemblyType = Parentname
+        Return InnerList.Add(newParent)
     End Function
     Default Public ReadOnly Property Item(ByVal index As Integer) As DriveParent
         Get
