@@ -345,16 +345,16 @@ NextEntry:
             End If
         End Sub
 
-        Private Sub ValidateAutoField(ByVal tTableName As String, ByVal fieldName As String)
+        Private Sub ValidateAutoField(ByVal tableName As String, ByVal fieldName As String)
             Dim fieldRows() As DataRow = mSchema.Select(String.Format("`ColumnName`='{0}'", fieldName.Replace("'", "''")))
             If fieldRows.Length = 0 Then
                 If mFixData Then
-                    Dim SQL As String = DefinitionAdd(tTableName, DefinitionAutoField(fieldName))
+                    Dim SQL As String = DefinitionAdd(tableName, DefinitionAutoField(fieldName))
                     Dim cmd As IDbCommand = GetCommandHelper(SQL)
                     cmd.ExecuteNonQuery()
                     cmd.Dispose()
                 Else
-                    mBroken.Add(tTableName + "." + fieldName)
+                    mBroken.Add(tableName + "." + fieldName)
                 End If
             End If
         End Sub
@@ -388,15 +388,11 @@ NextEntry:
         End Sub
 
         Public Function DefinitionAdd(ByVal TableName As String, ByVal ColumnDefinition As String) As String
-            Dim SQL As String
-            SQL = "ALTER TABLE [" & TableName & "] ADD " & ColumnDefinition
-            Return SQL
+            Return "ALTER TABLE [" & TableName & "] ADD " & ColumnDefinition
         End Function
 
         Public Function DefinitionAlter(ByVal TableName As String, ByVal ColumnDefinition As String) As String
-            Dim SQL As String
-            SQL = "ALTER TABLE [" & TableName & "] ALTER COLUMN " & ColumnDefinition
-            Return SQL
+            Return "ALTER TABLE [" & TableName & "] ALTER COLUMN " & ColumnDefinition
         End Function
 
         ''' <summary>
