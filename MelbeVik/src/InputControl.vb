@@ -18,23 +18,23 @@ Public Class InputControl
 
     Public ReadOnly Property Result() As Results
         Get
-            Dim Tempstruct As New Results
-            Tempstruct.Name = InputName
-            Tempstruct.Type = InputType
+            Dim inputResult As New Results
+            inputResult.Name = InputName
+            inputResult.Type = InputType
             Select Case MyInputType
                 Case XpressInputTypes.Text_Box
-                    Tempstruct.Value = Me.txtConfig.Text
+                    inputResult.Value = Me.txtConfig.Text
                 Case XpressInputTypes.Numeric_Text_Box
-                    Tempstruct.Value = Me.txtConfig.Text
+                    inputResult.Value = Me.txtConfig.Text
                 Case XpressInputTypes.Drop_Down
-                    Tempstruct.Value = Me.cboConfig.Text
+                    inputResult.Value = Me.cboConfig.Text
                 Case XpressInputTypes.Check_Box
                     ' Check box values are reported as "True" or "False".
-                    Tempstruct.Value = Me.chkConfig.Checked.ToString
+                    inputResult.Value = Me.chkConfig.Checked.ToString
                 Case XpressInputTypes.Spin_Button
-                    Tempstruct.Value = Me.spnConfig.Text
+                    inputResult.Value = Me.spnConfig.Text
             End Select
-            Return Tempstruct
+            Return inputResult
         End Get
     End Property
 
