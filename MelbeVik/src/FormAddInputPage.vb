@@ -299,21 +299,20 @@ Friend Class FormAddInputPage
             Case ViewModes.NumericTextBox
                 ' Numeric box rule: min strictly below max. Blank fields count as 0, so leaving
                 ' both blank (0 < 0) flags both fields.
-                Dim errorState As Boolean = ConvertToDouble(txtItemMinimumValue.Text) < ConvertToDouble(txtItemMaximumValue.Text)
-                Me.SetError(txtItemMinimumValue, errorState, result)
-                Me.SetError(txtItemMaximumValue, errorState, result)
+                Dim isRangeValid As Boolean = ConvertToDouble(txtItemMinimumValue.Text) < ConvertToDouble(txtItemMaximumValue.Text)
+                Me.SetError(txtItemMinimumValue, isRangeValid, result)
+                Me.SetError(txtItemMaximumValue, isRangeValid, result)
             Case ViewModes.SpinButton
                 txtItemIncrement.BackColor = Color.White
                 txtItemMinimumValue.BackColor = Color.White
                 txtItemMaximumValue.BackColor = Color.White
                 ' Both fields parse as 0 when blank or unparsable, so min must be strictly below
-                ' max; equal values mark both fields invalid. Here this flag is passed as "valid",
-                ' not as an error.
-                Dim errorState As Boolean = ConvertToDouble(txtItemMinimumValue.Text) < ConvertToDouble(txtItemMaximumValue.Text)
+                ' max; equal values mark both fields invalid.
+                Dim isRangeValid As Boolean = ConvertToDouble(txtItemMinimumValue.Text) < ConvertToDouble(txtItemMaximumValue.Text)
                 ' Spin button bounds must also be non-blank, so a blank min or max is an error
                 ' even when the other bound makes the comparison pass.
-                Me.SetError(txtItemMinimumValue, errorState AndAlso Not String.IsNullOrEmpty(txtItemMinimumValue.Text.Trim), result)
-                Me.SetError(txtItemMaximumValue, errorState AndAlso Not String.IsNullOrEmpty(txtItemMaximumValue.Text.Trim), result)
+                Me.SetError(txtItemMinimumValue, isRangeValid AndAlso Not String.IsNullOrEmpty(txtItemMinimumValue.Text.Trim), result)
+                Me.SetError(txtItemMaximumValue, isRangeValid AndAlso Not String.IsNullOrEmpty(txtItemMaximumValue.Text.Trim), result)
                 ' The increment must be non-blank, above 0 and no larger than the range. Example:
                 ' min 0, max 10 accepts 2.5 and 10 but rejects 12 and 0.
                 Me.SetError(txtItemIncrement,
@@ -344,8 +343,7 @@ Friend Class FormAddInputPage
         If name Is Nothing Then
             Return False
         End If
-        Dim Length As Integer = name.Length
-        If Length = 0 Then
+        If name.Length = 0 Then
             Return False
         End If
         Dim c As Integer = CType(name(0), IConvertible).ToInt32(Nothing)
@@ -432,7 +430,7 @@ Friend Class FormAddInputPage
         If InputName.Length < 2 Then Return False
         'check for invalid characters
         For i = 0 To InputName.Length - 1
-            ch = CChar(InputName.Chars(i))
+            ch = InputName.Chars(i)
             If Char.IsLetterOrDigit(ch) = False And CStr(ch) <> Chr(32) Then
                 Return False
             End If
@@ -468,9 +466,7 @@ Friend Class FormAddInputPage
     ''' </summary>
     Public Function ConvertToDouble(ByVal stringValue As String) As Double
         Dim output As Double
-        Dim result As Boolean
-        result = ConvertToDouble(stringValue, output)
-        If result Then
+        If ConvertToDouble(stringValue, output) Then
             Return output
         Else
             Return 0
