@@ -40,7 +40,7 @@ Public Class CalculationEngine
         If rule IsNot Nothing AndAlso rule.StartsWith("="c) Then
             slot.Rule = rule.Substring(1)
         Else
-            slot.Value = CType(rule, String)
+            slot.Value = rule
         End If
     End Function
     Public Function Calculate(ByVal rule As String, ByRef resultOK As Boolean, ByVal invalidFormulaString As String) As String
@@ -114,9 +114,9 @@ Public Class CalculationEngine
         If mEngine Is Nothing Then
             ' A fixed en-US culture keeps "." as the decimal separator whatever the Windows
             ' locale, so "=1.5*2" parses the same everywhere.
-            Dim currentThreadCulture = New CultureInfo("en-US") 'Unless means something else this will be the Dec point for Titan.
+            Dim engineCulture = New CultureInfo("en-US") 'Unless means something else this will be the Dec point for Titan.
 
-            mEngine = New ExecutionEngine(currentThreadCulture)
+            mEngine = New ExecutionEngine(engineCulture)
 
             ' Formulas can call only functions from these four libraries.
             mEngine.AddFunctions(GetType(Titan.Rules.Common.DateFunctions))
