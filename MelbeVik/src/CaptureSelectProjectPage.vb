@@ -88,8 +88,8 @@ Friend Class CaptureSelectProjectPage
 
     Public Function UpdateLocationOfChildren(ByVal oldPath As String, ByVal newPath As String, ByVal assemblyType As String) As Boolean
 
-        Dim atd As String
-        Dim ass As PartInfo.AssemblyTypeDetails
+        Dim typeName As String
+        Dim typeDetails As PartInfo.AssemblyTypeDetails
         Dim assemblyTypeDetails As Dictionary(Of String, PartInfo.AssemblyTypeDetails)
 
         Dim newLocation As String
@@ -98,18 +98,18 @@ Friend Class CaptureSelectProjectPage
         Dim changed As Boolean = False
 
         For Each pair As KeyValuePair(Of String, PartInfo.AssemblyTypeDetails) In assemblyTypeDetails
-            atd = pair.Key
-            ass = pair.Value
+            typeName = pair.Key
+            typeDetails = pair.Value
             ' Skips the assembly type whose own file was relocated. Its path has already been
             ' updated, and it must not be moved a second time.
-            If String.Compare(assemblyType, atd, StringComparison.OrdinalIgnoreCase) <> 0 Then
-                newLocation = RelocateEachAssemblyType(oldPath, newPath, ass)
+            If String.Compare(assemblyType, typeName, StringComparison.OrdinalIgnoreCase) <> 0 Then
+                newLocation = RelocateEachAssemblyType(oldPath, newPath, typeDetails)
                 ' Only types whose path really changes are written back. The return value is True
                 ' if at least one was updated.
-                If String.Compare(newLocation, ass.AssemblyFileName, StringComparison.OrdinalIgnoreCase) <> 0 Then
+                If String.Compare(newLocation, typeDetails.AssemblyFileName, StringComparison.OrdinalIgnoreCase) <> 0 Then
                     ' The lookup is by the file name without extension, so passing the old stored
                     ' path finds the same part.
-                    UpdateLocation(ass.AssemblyFileName, newLocation)
+                    UpdateLocation(typeDetails.AssemblyFileName, newLocation)
                     changed = True
                 End If
             End If
@@ -206,10 +206,10 @@ Friend Class CaptureSelectProjectPage
 
         If mTaskPane.OpenModelInSolidWorks(mCurrentProjectFileName) Then
             mTaskPane.ProjectModel = mCurrentProject
-            mTaskPane.UpdateActiveModel(False) 'BOTBUG-1462 - broke up mTaskpane.UpdateActiveModel(True) into this mTaskPane.UpdateActiveModel(False) and PopulateModelList(mCurrentProjectFileName)
+            mTaskPane.UpdateActiveModel(False)
             mEngine.Group.PartInfo.RefreshDrivePartData()
             ' Passing the file path marks a model as open when the list is rebuilt.
-            Me.PopulateModelList(mCurrentProjectFileName) 'BOTBUG-1462 - broke up mTaskpane.UpdateActiveModel(True) into mTaskpane.UpdateActiveModel(False) and this PopulateModelList(mCurrentProjectFileName)
+            Me.PopulateModelList(mCurrentProjectFileName)
             mTaskPane.Wizard.MoveNext()
         End If
     End Sub
@@ -246,7 +246,7 @@ Friend Class CaptureSelectProjectPage
         ' A blank selection does nothing.
         If String.IsNullOrEmpty(SelectedModelToOpen) Then Exit Sub
 
-        'BOTBUG-1753 Restore functionality to handle moved files
+        'Handle moved files
         If IO.File.Exists(SelectedModelToOpen) Then
             mCurrentProject = Path.GetFileNameWithoutExtension(SelectedModelToOpen)
             mCurrentProjectFileName = SelectedModelToOpen
