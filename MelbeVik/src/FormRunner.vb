@@ -180,8 +180,7 @@ Public Class FormRunner
         newInput.Required = Required
         newInput.ListData = ListData
         newInput.InputType = InputType
-        Dim pad As New System.Windows.Forms.Padding(3, 3, 3, 8)
-        newInput.Margin = pad
+        newInput.Margin = New System.Windows.Forms.Padding(3, 3, 3, 8)
 
         'Set ToolText for new input
         Select Case InputType
@@ -362,7 +361,7 @@ Public Class FormRunner
     ''' Set's the initial values of a part based on the users selections
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRun.Click
+    Private Sub btnRun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRun.Click
         BeginGeneration()
     End Sub
 
@@ -388,7 +387,7 @@ Public Class FormRunner
                 End If
             Next
 
-            'Added check to see if the part contains invalid characters CSC 020
+            'Added check to see if the part contains invalid characters
             If boolInvalidCharsInFileNameShown = False Then
 
                 'Bubble the apply selected event
@@ -409,7 +408,7 @@ Public Class FormRunner
 
 
     ''' <summary>
-    ''' Looks for invalid characters on outputs when a part/drawing/PDF is saved CSC 020
+    ''' Looks for invalid characters on outputs when a part/drawing/PDF is saved
     ''' </summary>
     ''' <remarks></remarks>
     Public Function CheckOutputFileCharacters() As Boolean
