@@ -29,7 +29,7 @@ Public Class CapturePageCapturedAssyStruct
     Public Event AfterCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
     Public Event BeforeCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs)
 
-    Private Sub tvwCurrentModelInSolidWorks_AfterCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles ComponentTree.AfterCheck
+    Private Sub ComponentTree_AfterCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles ComponentTree.AfterCheck
         RaiseEvent AfterCheck(sender, e)
     End Sub
 
@@ -37,7 +37,7 @@ Public Class CapturePageCapturedAssyStruct
     ''' Setting e.Cancel in a BeforeCheck handler stops the tick; sender is ComponentTree, not this
     ''' control.
     ''' </summary>
-    Private Sub tvwCurrentModelInSolidWorks_BeforeCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles ComponentTree.BeforeCheck
+    Private Sub ComponentTree_BeforeCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles ComponentTree.BeforeCheck
         RaiseEvent BeforeCheck(sender, e)
     End Sub
 

@@ -332,7 +332,7 @@ Partial Friend Class FormPage
         End If
     End Sub
 
-    Private Sub lvwInputValues_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvwFormItems.SelectedIndexChanged
+    Private Sub lvwFormItems_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvwFormItems.SelectedIndexChanged
         btnDelete.Enabled = True
         btnEdit.Enabled = True
 
