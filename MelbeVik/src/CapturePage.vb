@@ -1879,8 +1879,8 @@ ExitChecks:
 
         ' Needs a drive part. PopulateCurrentModelData calls this only after checking that one
         ' exists.
-        For Each drivePart As PartInformation.DriveCustomProp In mCurrentDrivePart.CustomProps
-            capturedCustomPropNames.Add(drivePart.Name)
+        For Each customProp As PartInformation.DriveCustomProp In mCurrentDrivePart.CustomProps
+            capturedCustomPropNames.Add(customProp.Name)
         Next
 
         ' Sorted with the same comparer that every BinarySearch below uses on this array. Mixing
