@@ -210,12 +210,9 @@ namespace Titan.Rules.Execution {
 				if (newParent == this || ChangeParentInternal_IsChild(this, newParent)) throw new InvalidOperationException();
 			}
 
-			// Paths are rebuilt before mParent is set. PropagateChangedParent reads
+			// Paths and roots are rebuilt before mParent is set. PropagateChangedParent reads
 			// newParent.mPath directly and does not read mParent.
 			PropagateChangedParent(newParent);
-
-			if (newParent == null) mRoot = null;
-			else mRoot = (newParent.Root == null) ? newParent : newParent.Root;
 
 			mParent = newParent;
 		}
