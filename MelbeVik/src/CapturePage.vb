@@ -750,7 +750,8 @@ Partial Friend Class CapturePage
 
             'Populate Drawing
             PopulateDrawingList()
-        Catch ex As Exception
+        Catch ex As Exception When Not CrashHelper.IsCriticalException(ex)
+            mIntegration.OnException(ex)
         End Try
     End Sub
 
@@ -1718,6 +1719,7 @@ ExitChecks:
             ' Blank the name/address controls...
             DimsAndFeatsPane.ClearCurrent(True)
         Catch ex As Exception When Not CrashHelper.IsCriticalException(ex)
+            mIntegration.OnException(ex)
         End Try
 
     End Sub
@@ -1766,6 +1768,7 @@ ExitChecks:
             ' Blank the name/address controls...
             DimsAndFeatsPane.ClearCurrent(True)
         Catch ex As Exception When Not CrashHelper.IsCriticalException(ex)
+            mIntegration.OnException(ex)
         End Try
     End Sub
 
@@ -1793,6 +1796,7 @@ ExitChecks:
 
             DimsAndFeatsPane.UpdateMissingDimensionsAndFeatures()
         Catch ex As Exception When Not CrashHelper.IsCriticalException(ex)
+            mIntegration.OnException(ex)
         End Try
 
     End Sub
@@ -1819,6 +1823,7 @@ ExitChecks:
 
             DimsAndFeatsPane.UpdateMissingDimensionsAndFeatures()
         Catch ex As Exception When Not CrashHelper.IsCriticalException(ex)
+            mIntegration.OnException(ex)
         End Try
     End Sub
 
@@ -2002,6 +2007,7 @@ ExitChecks:
             ' Hide no custom props link...
             CustomPropsPane.NoCustomPropertiesLink.Visible = False
         Catch ex As Exception When Not CrashHelper.IsCriticalException(ex)
+            mIntegration.OnException(ex)
         End Try
     End Sub
 
@@ -2038,6 +2044,7 @@ ExitChecks:
             End If
 
         Catch ex As Exception When Not CrashHelper.IsCriticalException(ex)
+            mIntegration.OnException(ex)
         End Try
     End Sub
 
@@ -2094,6 +2101,10 @@ ExitChecks:
 
         ' An empty name clears every stored drawing. Any other name is added, and adding the same
         ' file as an existing drawing adds nothing. Either way the result is saved.
+        If (mCurrentDrivePart Is Nothing) Then
+            Exit Sub
+        End If
+
         If String.IsNullOrEmpty(drawingFileName) Then
             ' Remove all drawing information if no drawing, but "Add No Drawing" is checked...
             ' NOTE: It is deliberate that we remove the drawings in reverse order here!
