@@ -367,6 +367,7 @@ Public Class CapturePageDimsAndFeats
             NameText.Margin = mNameTextErrorMargin
         Else
             NameText.Margin = mNameTextNormalMargin
+            ValidationProvider.SetError(NameText, Nothing)
         End If
         ' Any enabled state wins over an earlier message, so the icon is cleared and the margin
         ' restored.
@@ -498,6 +499,8 @@ Public Class CapturePageDimsAndFeats
                 End If
                 mEditState = FeatsAndDimsEditState.Adding
                 RemoveButton.Enabled = False
+                NameText.ReadOnly = False
+                NameText.Enabled = True
             Else
                 AddUpdateButton.Text = Strings.ctlCaptureModel_FeatsDimsAddButton_Update
                 SetName(dwFeature.PrettyName)
@@ -584,6 +587,10 @@ Public Class CapturePageDimsAndFeats
             Else
                 CancelButton.Enabled = True
                 RemoveButton.Enabled = True
+                If Not mWasCollapsed Then
+                    SplitPanel.Panel2Collapsed = False
+                    mWasCollapsed = True
+                End If
                 TypeImage.Image = mCommonImageList.Images.Item(GetFeatureImageKeyWithEnsure(typeName))
             End If
         End If
