@@ -125,7 +125,7 @@ Friend Class CaptureSelectProjectPage
         ' Otherwise the stored path is returned unchanged, and the caller treats that as "no
         ' change".
         If Not File.Exists(assemblyDetails.AssemblyFileName) Then ' Don't recursivly search the drive, just of the part in the originally repositioned path
-            If Path.GetDirectoryName(assemblyDetails.AssemblyFileName).StartsWith(oldPath) Then
+            If (Path.GetDirectoryName(assemblyDetails.AssemblyFileName) & Path.DirectorySeparatorChar).StartsWith(oldPath & Path.DirectorySeparatorChar) Then
                 ' Skips oldPath and the separator after it. With oldPath "C:\A", the file
                 ' "C:\A\sub\x.sldprt" and newPath "D:\B", this gives "D:\B\sub\x.sldprt".
                 Dim newLocation As String = Path.Combine(newPath, assemblyDetails.AssemblyFileName.Substring(oldPath.Length + 1))
@@ -263,13 +263,16 @@ Friend Class CaptureSelectProjectPage
             If GlobalizationHelper.Show(String.Format(Strings.Generic_FileMissing_and_Browse, SelectedModelToOpen), "QuadeFenXpress", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Information) = DialogResult.Yes Then
                 ' The filter allows only the exact missing file name, so the user can pick a copy
                 ' of that file but no other. The extension decides the Assembly or Part label.
+                Dim originalFilter As String = OpenModelDialog.Filter
                 OpenModelDialog.FileName = Path.GetFileName(SelectedModelToOpen)
                 If String.Compare(Path.GetExtension(SelectedModelToOpen), Strings.SolidWorks_Assembly_Extension_LowerCase, StringComparison.OrdinalIgnoreCase) = 0 Then
                     OpenModelDialog.Filter = String.Format("SolidWorks Assembly ({0})|{0}", OpenModelDialog.FileName)
                 Else
                     OpenModelDialog.Filter = String.Format("SolidWorks Part ({0})|{0}", OpenModelDialog.FileName)
                 End If
-                If OpenModelDialog.ShowDialog() = DialogResult.OK Then
+                Dim relocateResult As DialogResult = OpenModelDialog.ShowDialog()
+                OpenModelDialog.Filter = originalFilter
+                If relocateResult = DialogResult.OK Then
                     ' The top-level file is updated first. After that, its children are moved by
                     ' folder, relative to the old and new directories.
                     If File.Exists(OpenModelDialog.FileName) AndAlso Me.UpdateLocation(SelectedModelToOpen, OpenModelDialog.FileName) Then
