@@ -218,7 +218,7 @@ Partial Friend Class FormPage
 
                     If lvwFormItems.Items.Count > 0 Then
 
-                        If (lvwFormItems.Items.Count - 2) > iIndex Or iIndex = 0 Then
+                        If lvwFormItems.Items.Count > iIndex Or iIndex = 0 Then
                             lvwFormItems.Items(iIndex).Selected = True
                         Else
                             lvwFormItems.Items(iIndex - 1).Selected = True
@@ -382,7 +382,7 @@ Partial Friend Class FormPage
 
             TableLayoutPanel1.Controls.Remove(Me.lvwFormItems)
             TableLayoutPanel1.Controls.Add(Me.FormRunner, mListColumn, mListRow)
-            TableLayoutPanel1.Controls.SetChildIndex(Me.FormRunner, mListRow)
+            TableLayoutPanel1.Controls.SetChildIndex(Me.FormRunner, 0)
             TableLayoutPanel1.SetRowSpan(Me.FormRunner, TableLayoutPanel1.GetRowSpan(Me.lvwFormItems))
             Me.FormRunner.Dock = DockStyle.Fill
             Me.FormRunner.Margin = New Padding(3, 0, 0, 3)
