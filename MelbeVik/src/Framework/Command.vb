@@ -202,7 +202,9 @@ Namespace Framework
                     Dim preAvailability As Boolean = IsAvailable
                     mIsEnabled = value
                     RaiseEvent IsEnabledChanged(Me, System.EventArgs.Empty)
-                    RaiseEvent IsAvailableChanged(Me, System.EventArgs.Empty)
+                    If (preAvailability <> IsAvailable) Then
+                        RaiseEvent IsAvailableChanged(Me, System.EventArgs.Empty)
+                    End If
 
                 End Set
 
