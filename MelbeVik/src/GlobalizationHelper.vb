@@ -21,6 +21,6 @@ Public Class GlobalizationHelper
 
     Public Shared Function Show(ByVal [text] As String, ByVal caption As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon) As DialogResult
         ' The first button is always the default, and no help button is shown.
-        Show = MessageBox.Show(text, "QuadeFenXpress", buttons, icon, MessageBoxDefaultButton.Button1, mMessageBoxOptions, False)
+        Show = MessageBox.Show(text, caption, buttons, icon, MessageBoxDefaultButton.Button1, mMessageBoxOptions, False)
     End Function
 End Class
