@@ -82,7 +82,15 @@ Public Class Group
     End Try
 
     ' Validate and repair
-    GroupValidator.Repair(connection, False)
+    Try
+      GroupValidator.Repair(connection, False)
+    Catch
+      Try
+        connection.Close()
+      Catch
+      End Try
+      Throw
+    End Try
 
     Return New Group(engine, connection)
   End Function
@@ -424,6 +432,7 @@ Public Class Group
     drivePart.DriveConfiguration = driven
     drivePart.SetConfigDriven(driven)
     Me.PartInfo.UpDateDrivePart(drivePart.AssemblyType, drivePart)
+    Return True
   End Function
   ' Close the group.
   Friend Sub Close()
