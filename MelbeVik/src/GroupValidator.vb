@@ -33,11 +33,12 @@ Friend Class GroupValidator
         ''' </summary>
         Public Sub Validate(ByVal checkVersion As Boolean)
 
-            Dim reader As New XmlTextReader(ResourceUtility.ManifestResourceToStream("MelbeVik.GroupSchema.xml"))
-            ' With no resolver, loading the schema fetches no external DTDs or entities.
-            reader.XmlResolver = Nothing
             Dim schemaDoc As New XmlDocument
-            schemaDoc.Load(reader)
+            Using reader As New XmlTextReader(ResourceUtility.ManifestResourceToStream("MelbeVik.GroupSchema.xml"))
+                ' With no resolver, loading the schema fetches no external DTDs or entities.
+                reader.XmlResolver = Nothing
+                schemaDoc.Load(reader)
+            End Using
 
             checkVersion = False
             If checkVersion = True Then
