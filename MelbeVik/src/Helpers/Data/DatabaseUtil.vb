@@ -235,7 +235,8 @@ Namespace Helpers.Data
             ElseIf (SqlType Is GetType(Double)) OrElse _
                     (SqlType Is GetType(Int16)) OrElse _
                     (SqlType Is GetType(Integer)) OrElse _
-                    (SqlType Is GetType(Long)) Then
+                    (SqlType Is GetType(Long)) OrElse _
+                    (SqlType Is GetType(Boolean)) Then
                 Me.iobjDefinition.AppendFormat("," + Me.strOpenBracket + "{0}" + Me.strCloseBracket, Name)
                 Me.iobjDeclaration.AppendFormat(",{0}", Value)
             Else
@@ -249,19 +250,21 @@ Namespace Helpers.Data
             Result.AppendFormat("INSERT INTO " + Me.strOpenBracket + "{0}" + Me.strCloseBracket + " ", Table.Replace("'", "''"))
 
             ' Column names
-            If MyExistingInsertBeforeString <> "" Then
+            Dim BeforeString As String = MyExistingInsertBeforeString
+            If BeforeString <> "" AndAlso iobjDefinition.Length > 0 Then
                 ' A preset column list is joined to the added columns with ", ".
-                MyExistingInsertBeforeString &= ", "
+                BeforeString &= ", "
             End If
             ' Remove extra comma at the start of the statement.
-            Result.AppendFormat("({0}) ", MyExistingInsertBeforeString & iobjDefinition.ToString(1, iobjDefinition.Length - 1))
+            Result.AppendFormat("({0}) ", BeforeString & If(iobjDefinition.Length > 0, iobjDefinition.ToString(1, iobjDefinition.Length - 1), ""))
             ' Values
-            If MyExistingInsertAfterString <> "" Then
-                MyExistingInsertAfterString &= ", "
+            Dim AfterString As String = MyExistingInsertAfterString
+            If AfterString <> "" AndAlso iobjDeclaration.Length > 0 Then
+                AfterString &= ", "
             End If
 
             ' Remove extra comma at the start of the statement.
-            Result.AppendFormat("VALUES ({0}) ", MyExistingInsertAfterString & iobjDeclaration.ToString(1, iobjDeclaration.Length - 1))
+            Result.AppendFormat("VALUES ({0}) ", AfterString & If(iobjDeclaration.Length > 0, iobjDeclaration.ToString(1, iobjDeclaration.Length - 1), ""))
 
             Return Result.ToString()
         End Function
@@ -413,12 +416,13 @@ Namespace Helpers.Data
             If iobjDeclaration.Length = 0 Then
                 Result.AppendFormat("SET {0}", MyExistingUpdateString)
             Else
-                If MyExistingUpdateString <> "" Then
-                    MyExistingUpdateString &= ", "
+                Dim UpdateString As String = MyExistingUpdateString
+                If UpdateString <> "" Then
+                    UpdateString &= ", "
                 End If
 
                 ' Dropping the first character of ", [A]=1, [B]='x'" leaves " [A]=1, [B]='x'".
-                Result.AppendFormat("SET {0}", MyExistingUpdateString & iobjDeclaration.ToString(1, iobjDeclaration.Length - 1))
+                Result.AppendFormat("SET {0}", UpdateString & iobjDeclaration.ToString(1, iobjDeclaration.Length - 1))
             End If
 
             ' An empty WhereClause returns "", which leaves only a trailing space.
