@@ -40,9 +40,9 @@ Public Class InputControl
 
     Public ReadOnly Property ResultMessage() As String
         Get
-            ' The message is returned only while the warning icon shows, which is when ResultOK is
-            ' False.
-            If picWarning.Visible = True Then
+            ' The message is returned only while ResultOK is False, which is when the warning icon
+            ' is set to show.
+            If MyResultOK = False Then
                 Return mToolTip
             Else
                 Return ""
@@ -207,10 +207,10 @@ Public Class InputControl
             End If
             If value = True And cboConfig.Text = "" Then
                 cboConfig.BackColor = Color.Linen
-                ResultOK = False
+                If MyInputType = XpressInputTypes.Drop_Down Then ResultOK = False
             Else
                 cboConfig.BackColor = Color.White
-                ResultOK = True
+                If MyInputType = XpressInputTypes.Drop_Down Then ResultOK = True
             End If
         End Set
     End Property
@@ -260,11 +260,12 @@ Public Class InputControl
     End Sub
 
     ''' <summary>
-    ''' Counts the digits after a '.' in the value's current-culture text. For 0.25 the text is
-    ''' "0.25", the dot is at 1, and 4 - 1 - 1 = 2. Text with no dot gives 0.
+    ''' Counts the digits after the current culture's decimal separator in the value's text. For
+    ''' 0.25 the text is "0.25", the separator is at 1, and 4 - 1 - 1 = 2. Text with no separator
+    ''' gives 0.
     ''' </summary>
     Private Function GetDecimalPlaces(ByVal value As Double) As Integer
-        Dim decimalpos As Integer = value.ToString.IndexOf("."c)
+        Dim decimalpos As Integer = value.ToString.IndexOf(CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
         If decimalpos >= 0 Then
             Return value.ToString.Length - decimalpos - 1
         Else
@@ -361,8 +362,9 @@ Public Class InputControl
     End Sub
 
     ''' <summary>
-    ''' Only a numeric text box is filtered. It allows digits, Backspace and one decimal separator,
-    ''' using the first character of the current culture's separator. A minus sign is blocked.
+    ''' Only a numeric text box is filtered. It allows digits, control keys such as Backspace and
+    ''' Ctrl+V, and one decimal separator, using the first character of the current culture's
+    ''' separator. A minus sign is blocked.
     ''' Pasted text is not filtered here, but TextChanged flags it if it does not parse.
     ''' </summary>
     Private Sub txtConfig_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtConfig.KeyPress
@@ -375,11 +377,11 @@ Public Class InputControl
                 End If
             Next index
             If decimalpresent Then
-                If Char.IsNumber(e.KeyChar) = False And e.KeyChar <> ControlChars.Back Then
+                If Char.IsNumber(e.KeyChar) = False And Char.IsControl(e.KeyChar) = False Then
                     e.Handled = True
                 End If
             Else
-                If Char.IsNumber(e.KeyChar) = False And e.KeyChar <> ControlChars.Back And e.KeyChar <> CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator(0) Then
+                If Char.IsNumber(e.KeyChar) = False And Char.IsControl(e.KeyChar) = False And e.KeyChar <> CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator(0) Then
                     e.Handled = True
                 End If
             End If
