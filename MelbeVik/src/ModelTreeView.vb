@@ -370,6 +370,10 @@ Public Class ModelTreeView
         If (mProjects Is Nothing) OrElse (mProjects.Length = 0) Then
             'Go through "top level assemblies"
             For Each AssyKVP As KeyValuePair(Of String, PartInfo.AssemblyTypeDetails) In mTopLevelAssyDictionary
+                If mIncludeAllDetail Then
+                    mEngine.Group.PartInfo.RefreshOutputData(AssyKVP.Key)
+                    mOutputdata = mEngine.Group.PartInfo.OutputDataCompleteDictionary
+                End If
                 Dim newNode As TreeNode = Me.CreateNodeByAssembly(AssyKVP.Key, "0001", AssyKVP.Key, list, "")
                 If newNode IsNot Nothing Then
                     tvwModels.Nodes.Add(newNode)
@@ -391,8 +395,8 @@ Public Class ModelTreeView
                     ' wrap (10000 gives "0000"), so IDs stay distinct only below that.
                     Dim newNode As TreeNode = Me.CreateNodeByAssembly(Project, (nodeCount + 10000).ToString.Substring(1), Project, list, "")
                     If newNode IsNot Nothing Then
+                        tvwModels.Nodes.Add(newNode)
                         If selectFirstNode AndAlso (Not firstNodeSelected) Then
-                            tvwModels.Nodes.Add(newNode)
                             tvwModels.SelectedNode = newNode
                             firstNodeSelected = True
                         End If
@@ -591,9 +595,9 @@ Public Class ModelTreeView
         End If
 
 
-        ' mOutputdata must already hold the rule table here. It is loaded only in the project loop
-        ' of PopulateTreeViewByAssembly when IncludeAllDetail is set, and every PopulateTreeview
-        ' resets it to Nothing.
+        ' mOutputdata must already hold the rule table here. It is loaded in PopulateTreeViewByAssembly
+        ' for each project or top-level assembly when IncludeAllDetail is set, and every
+        ' PopulateTreeview resets it to Nothing.
         If Not mOutputdata.TryGetValue(FullPath, MyLine) Then
             ' A model with no stored file-name rule gets a new line in the output table before it
             ' is shown.
@@ -642,7 +646,7 @@ Public Class ModelTreeView
         If MyPart.DriveConfiguration Then
             If Not mOutputdata.TryGetValue(FullPath + ".Configuration", MyLine) Then
                 MyLine = mEngine.Group.OutputData(MyPart).AddOutputDataToTable(Project, FullPath & ".Configuration", MyNode.Text, FullPath, XpressOutputTypes.Configuration, XpressOutputTypes.Configuration.ToString, Strings.InvalidFormula)
-                mOutputdata(FullPath) = MyLine
+                mOutputdata(FullPath & ".Configuration") = MyLine
             End If
             If MyLine.Formula = String.Empty Then
                 strNodeText = LocalizationHelper.GetOutputLocalizedFromEnum(MyLine.Type) & Strings.ModelTreeView_RuleWithNoFormula
@@ -667,7 +671,7 @@ Public Class ModelTreeView
 
             If Not mOutputdata.TryGetValue(FullPath + "." + MyDimension.PrettyName, MyLine) Then
                 MyLine = mEngine.Group.OutputData(MyPart).AddOutputDataToTable(Project, FullPath + "." + MyDimension.PrettyName, MyNode.Text, FullPath, XpressOutputTypes.Dimension, MyDimension.PrettyName, Strings.InvalidFormula)
-                mOutputdata(FullPath) = MyLine
+                mOutputdata(FullPath + "." + MyDimension.PrettyName) = MyLine
             End If
 
             If MyLine.Formula = String.Empty Then
@@ -695,7 +699,7 @@ Public Class ModelTreeView
 
             If Not mOutputdata.TryGetValue(FullPath + "." + MyFeature.PrettyName, MyLine) Then
                 MyLine = mEngine.Group.OutputData(MyPart).AddOutputDataToTable(Project, FullPath + "." + MyFeature.PrettyName, MyNode.Text, FullPath, XpressOutputTypes.Feature, MyFeature.PrettyName, Strings.InvalidFormula)
-                mOutputdata(FullPath) = MyLine
+                mOutputdata(FullPath + "." + MyFeature.PrettyName) = MyLine
             End If
 
             If MyLine.Formula = String.Empty Then
@@ -721,7 +725,7 @@ Public Class ModelTreeView
 
             If Not mOutputdata.TryGetValue(FullPath + "." + myCustomProp.Name, MyLine) Then
                 MyLine = mEngine.Group.OutputData(MyPart).AddOutputDataToTable(Project, FullPath + "." + myCustomProp.Name, MyNode.Text, FullPath, XpressOutputTypes.Custom_Property, myCustomProp.Name, Strings.InvalidFormula)
-                mOutputdata(FullPath) = MyLine
+                mOutputdata(FullPath + "." + myCustomProp.Name) = MyLine
             End If
 
 
@@ -1142,7 +1146,7 @@ Public Class ModelTreeView
             item.Selected = True
             RaiseEvent ListItemDoubleClicked(Me, New ModelListViewEventArgs(SelectedListItem))
         Else
-            If Not (SelectedNode Is Nothing) Then
+            If Not (SelectedListItem Is Nothing) Then
                 RaiseEvent ListItemDoubleClicked(Me, New ModelListViewEventArgs(SelectedListItem))
             End If
         End If
