@@ -166,6 +166,7 @@ End Class
         newDriveFeature.mCurrentValue = mCurrentValue
         newDriveFeature.mParameterName = mParameterName
         newDriveFeature.mAssemblyName = mAssemblyName
+        newDriveFeature.mType = mType
         Return newDriveFeature
     End Function
 
