@@ -588,13 +588,14 @@ Namespace PartInformation
                 Return mAssemblyFileName
             End Get
             Set(ByVal Value As String)
+                Dim strOldFileName As String = AssemblyFileName
                 ' Both tables are rewritten on a rename. tab_PartParams rows that held the old
                 ' name get the new name in AssemblyFileName and in ComponentFileName.
                 objGroup.DbExecute(Group.DbBuildQuery(SQL_UPDATE_FILE_LOCATION, Value, mAssemblyType))
                 ' This must run before the field is reassigned below, because its WHERE clause
-                ' matches on the old file name. It reads the field directly, so the old name is
-                ' whatever is cached, and nothing is fetched from the database first.
-                objGroup.DbExecute(Group.DbBuildQuery(SQL_UPDATE_FILE_LOCATION_IN_TAB_PARTPARAMS, Value, mAssemblyFileName))
+                ' matches on the old file name. The old name is read through the getter before
+                ' the AssemblyType row changes, so it is loaded from the database if not cached.
+                objGroup.DbExecute(Group.DbBuildQuery(SQL_UPDATE_FILE_LOCATION_IN_TAB_PARTPARAMS, Value, strOldFileName))
                 mAssemblyFileName = Value
             End Set
         End Property
@@ -676,7 +677,7 @@ Namespace PartInformation
         Public Function DeleteClone(ByVal fileName As String) As Boolean
             objGroup.DbExecute("DELETE FROM [CloneList] " & _
                     " WHERE [NewFileName] = '" & DatabaseUtil.SqlSafe(fileName) & "'")
-
+            Return True
         End Function
 
         Public ReadOnly Property RelativePath(ByVal CloneNameIn As String) As String
