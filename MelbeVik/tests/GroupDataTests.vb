@@ -53,6 +53,20 @@ Public Class GroupDataTests
     End Sub
 
     <Fact>
+    Public Sub SubAssemblyRemovedFromOneParentKeepsItsOwnChildren()
+        mEngine.CreateGroup(mPath)
+        Dim group As Group = mEngine.Group
+        group.OpenProject()
+        Dim part As DrivePart = group.AddDrivePart("/models/Arm.SLDASM", "Arm")
+        group.AddParentChildRelationShip(part, "Left", "Arm")
+        group.AddParentChildRelationShip(part, "Right", "Arm")
+        group.AddParentChildRelationShip(part, "Arm", "Pin")
+
+        Assert.True(group.DeleteDrivePart("Arm", "Left", "", ""))
+        Assert.Equal({"Pin"}, Reopen().PartInfo.ParentChildDictionary("Arm"))
+    End Sub
+
+    <Fact>
     Public Sub InputsAreAddedReorderedAndDeleted()
         mEngine.CreateGroup(mPath)
         Dim inputs As XpressInputs = mEngine.Group("Frame")

@@ -563,10 +563,12 @@ Public Class PartInfo
         Dim count As Integer = Me.objDatabase.DbGetValue(Of Integer)("SELECT COUNT(*) FROM [AssemblyType] WHERE [AssemblyFileName] = '" & MelbeVik.Helpers.Data.DatabaseUtil.SqlSafe(AssemblyFileName) & "'", 0)
         'If the component is not already saved in AssemblyType ...
         If count < 1 Then
+            Dim inserted As Boolean = False
             Try
                 ' Id is written only when the insert succeeds. On any exception, or when the file
                 ' already exists, the caller's Id keeps the value it had before the call.
                 Id = Me.objDatabase.DbExecuteAndGetId("INSERT INTO [AssemblyType] ([AssemblyType], [AssemblyFileName]) VALUES ('" & MelbeVik.Helpers.Data.DatabaseUtil.SqlSafe(AssemblyType) & "', '" & MelbeVik.Helpers.Data.DatabaseUtil.SqlSafe(AssemblyFileName) & "')")
+                inserted = True
                 'assyTypeDetails is an AssemblyTypeDetail
                 Dim assyTypeDetails As AssemblyTypeDetails
                 assyTypeDetails = New AssemblyTypeDetails
@@ -584,6 +586,9 @@ Public Class PartInfo
                 Return objAssembly
             Catch ex As Exception
                 'This Add method could be called twice before the XpressInputData query picks up new records.
+                If inserted OrElse Me.objDatabase.DbGetValue(Of Integer)("SELECT COUNT(*) FROM [AssemblyType] WHERE [AssemblyFileName] = '" & MelbeVik.Helpers.Data.DatabaseUtil.SqlSafe(AssemblyFileName) & "'", 0) < 1 Then
+                    Throw
+                End If
                 Return Nothing
             End Try
         Else
@@ -592,21 +597,21 @@ Public Class PartInfo
     End Function
 
     ''' <summary>
-    ''' Steps run in this order. First the link to this parent is removed. Then the assembly's own
-    ''' child links are removed. Then the remaining uses are counted, so the link just deleted is no
-    ''' longer counted. Component data is removed only when no other parent still lists the
-    ''' assembly. The cached dictionaries are rebuilt from the database at the end.
+    ''' Steps run in this order. First the link to this parent is removed. Then the remaining uses
+    ''' are counted, so the link just deleted is no longer counted. The assembly's own child links
+    ''' and component data are removed only when no other parent still lists the assembly. The
+    ''' cached dictionaries are rebuilt from the database at the end.
     ''' </summary>
     Public Function Delete(ByVal AssemblyName As String, ByVal ParentAssemblyName As String, _
             ByVal ProjectName As String, ByVal FullPath As String) As Boolean
         'delete any reference to the assembly from the database
         'Delete assembly reference from ParentChild table
         Me.objDatabase.DbExecute("DELETE FROM [ParentChild] WHERE [Parent] = '" & MelbeVik.Helpers.Data.DatabaseUtil.SqlSafe(ParentAssemblyName) & "' AND [Child] = '" & MelbeVik.Helpers.Data.DatabaseUtil.SqlSafe(AssemblyName) & "'")
-        'Delete where the assembly is the Parent in the ParentChild table
-        Me.objDatabase.DbExecute("DELETE FROM [ParentChild] WHERE [Parent] = '" & MelbeVik.Helpers.Data.DatabaseUtil.SqlSafe(AssemblyName) & "'")
 
         'Only delete the components if part is only used once, in one place
         If Me.IsPartUsedAnyWhereElse(AssemblyName, ParentAssemblyName) = False Then
+            'Delete where the assembly is the Parent in the ParentChild table
+            Me.objDatabase.DbExecute("DELETE FROM [ParentChild] WHERE [Parent] = '" & MelbeVik.Helpers.Data.DatabaseUtil.SqlSafe(AssemblyName) & "'")
             'Delete the component from AssemblyType
             Me.objDatabase.DbExecute("DELETE FROM [AssemblyType] WHERE [AssemblyType] = '" & MelbeVik.Helpers.Data.DatabaseUtil.SqlSafe(AssemblyName) & "'")
             'All parameters of component
@@ -622,6 +627,7 @@ Public Class PartInfo
         End If
         'Refresh DrivePart Data
         Me.RefreshDrivePartData()
+        Return True
     End Function
 
     Private Function IsPartUsedAnyWhereElse(ByVal WhichAssyName As String, ByVal WhichParentName As String) As Boolean
