@@ -106,8 +106,8 @@ Friend Class ReportPage
     End Sub
 
     Private Sub mReport_Updated(sender As Object, e As EventArgs) Handles mReport.Updated
-        btnEdit.Enabled = IsValid
-        btnFinish.Enabled = IsValid
+        btnEdit.Enabled = Not mTaskPane.IsGenerating AndAlso IsValid
+        btnFinish.Enabled = Not mTaskPane.IsGenerating AndAlso IsValid
     End Sub
 
 #End Region
