@@ -20,7 +20,7 @@ Namespace Reporting
             Get
                 ' Reading this moves the current node up to the root, so anything written
                 ' afterwards attaches to the root rather than to the open step.
-                While mCurrentNode.Parent IsNot Nothing
+                While mCurrentNode IsNot Nothing AndAlso mCurrentNode.Parent IsNot Nothing
                     mCurrentNode = mCurrentNode.Parent
                 End While
                 Return mCurrentNode
