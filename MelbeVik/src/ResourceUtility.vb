@@ -15,7 +15,7 @@ Friend Class ResourceUtility
         Dim manifestStream As Stream = GetCallingAssembly().GetManifestResourceStream(fullResourceName)
         Dim byteBuf(CInt(manifestStream.Length) - 1) As Byte
         manifestStream.Read(byteBuf, 0, byteBuf.Length)
-        Dim resultString As String = Encoding.UTF8.GetString(byteBuf)
+        Dim resultString As String = New StreamReader(New MemoryStream(byteBuf), Encoding.UTF8, True).ReadToEnd()
         manifestStream.Close()
         Return resultString
     End Function
@@ -24,12 +24,16 @@ Friend Class ResourceUtility
      ByVal fullResourceName As String, _
      ByVal destinationPath As String)
         Dim manifestStream As Stream = GetCallingAssembly().GetManifestResourceStream(fullResourceName)
-        Dim byteBuf(CInt(manifestStream.Length) - 1) As Byte
-        Dim manifestFile As New FileStream(destinationPath, FileMode.CreateNew)
-        manifestStream.Read(byteBuf, 0, byteBuf.Length)
-        manifestFile.Write(byteBuf, 0, byteBuf.Length)
-        manifestStream.Close()
-        manifestFile.Close()
-        byteBuf = Nothing
+        Dim manifestFile As FileStream = Nothing
+        Try
+            Dim byteBuf(CInt(manifestStream.Length) - 1) As Byte
+            manifestFile = New FileStream(destinationPath, FileMode.CreateNew)
+            manifestStream.Read(byteBuf, 0, byteBuf.Length)
+            manifestFile.Write(byteBuf, 0, byteBuf.Length)
+            byteBuf = Nothing
+        Finally
+            If manifestStream IsNot Nothing Then manifestStream.Close()
+            If manifestFile IsNot Nothing Then manifestFile.Close()
+        End Try
     End Sub
 End Class
