@@ -194,6 +194,7 @@ Partial Class RulesPage
                 PopulateTree(mEngine, mTaskPane.ProjectModel, tvwCapture.RuleSelection)
             End If
         End If
+        Dialog.Dispose()
         ' This runs even when nothing was selected or the dialog was cancelled.
         mTaskPane.UpdateRuleState()
     End Sub
