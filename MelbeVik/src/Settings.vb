@@ -94,10 +94,10 @@ Public Class Settings
         ''Root element is now the node we want to insert our attribute eleemnt into
         ''Find pre-existing attribute in this branch
         Dim attributeElement As XmlElement = Nothing
-        ' This search also covers descendants, so a same-ID setting inside a nested collection
-        ' can match first.
-        For Each node As XmlNode In rootElement.GetElementsByTagName(SETTING)
-            If node.NodeType = XmlNodeType.Element AndAlso node.Attributes(SETTINGNAME).Value = name Then
+        ' Only direct children are searched, so a same-ID setting inside a nested collection
+        ' is not matched.
+        For Each node As XmlNode In rootElement.ChildNodes
+            If node.NodeType = XmlNodeType.Element AndAlso node.Name = SETTING AndAlso node.Attributes(SETTINGNAME).Value = name Then
                 attributeElement = DirectCast(node, XmlElement)
                 Exit For
             End If
@@ -115,9 +115,9 @@ Public Class Settings
         'Check whether the directory exists
         Dim directoryPath As String = Path.GetDirectoryName(sUserSettingsPath)
         ' XmlDocument.Save does not create missing folders.
-        If Not Directory.Exists(directoryPath) Then Directory.CreateDirectory(directoryPath)
         ''Save our user settings xml document
         Try
+            If Not Directory.Exists(directoryPath) Then Directory.CreateDirectory(directoryPath)
             mUserSettings.Save(sUserSettingsPath)
         Catch ex As IO.IOException
             If File.Exists(sOldSettingsBorkedFile) Then
@@ -125,6 +125,7 @@ Public Class Settings
                 Try
                     'delete the file
                     File.Delete(sOldSettingsBorkedFile)
+                    Directory.CreateDirectory(directoryPath)
                     mUserSettings.Save(sUserSettingsPath)
                 Catch exII As Exception
                     'fail silently
@@ -181,8 +182,8 @@ Public Class Settings
 
         ''We should now be in the correct place in XML to look for our setting
         Dim settingElement As XmlElement = Nothing
-        For Each node As XmlNode In rootElement.GetElementsByTagName(SETTING)
-            If node.NodeType = XmlNodeType.Element AndAlso node.Attributes(SETTINGNAME).Value = name Then
+        For Each node As XmlNode In rootElement.ChildNodes
+            If node.NodeType = XmlNodeType.Element AndAlso node.Name = SETTING AndAlso node.Attributes(SETTINGNAME).Value = name Then
                 settingElement = DirectCast(node, XmlElement)
                 Exit For
             End If
