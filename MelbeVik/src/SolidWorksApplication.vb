@@ -63,6 +63,9 @@ Public Class SolidWorksApplication
 		Dim docError As Integer
 		Try
 			SWModelDoc = CType(MySldWorks.ActivateDoc2(FileName, True, docError), ModelDoc2)
+			If SWModelDoc Is Nothing Then
+				Return False
+			End If
 			MyModelDoc = New SolidWorksModel(SWModelDoc)
 			Return True
 		Catch ex As Exception
@@ -221,8 +224,8 @@ Public Class SolidWorksApplication
 			MySldWorks.ExitApp()
 		End If
 		MySldWorks = Nothing
-		GC.WaitForPendingFinalizers()
 		GC.Collect()
+		GC.WaitForPendingFinalizers()
 	End Sub
 
 	''' <summary>
