@@ -72,6 +72,7 @@ Public Class SolidWorksGeneration
             ' An existing target is returned as it stands: it is not opened, driven or saved
             ' again. This is what keeps repeated calls for the same child cheap.
             If File.Exists(strNewPartFileName) Then
+                If ReportOnPresenceOfFile AndAlso Not MyReport Is Nothing Then MyReport.WriteEndProcess(True)
                 GenerateModelNow = strNewPartFileName
             Else
 
@@ -93,9 +94,11 @@ Public Class SolidWorksGeneration
 
                 If strNewPartFileName = String.Empty Then
                     Trace.WriteLine("Unable to create file " & .NewFileName)
+                    If ReportOnPresenceOfFile AndAlso Not MyReport Is Nothing Then MyReport.WriteEndProcess(False)
                     GenerateModelNow = String.Empty
                 ElseIf Not File.Exists(strNewPartFileName) Then
                     Trace.WriteLine("New file cannot be found -  " & .NewFileName)
+                    If ReportOnPresenceOfFile AndAlso Not MyReport Is Nothing Then MyReport.WriteEndProcess(False)
                     GenerateModelNow = String.Empty
                 Else
                     Trace.WriteLine("New file created successfully -  " & .NewFileName)
@@ -236,7 +239,7 @@ Public Class SolidWorksGeneration
                     If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Reporting_could_not_be_found, OldAssemblyName), False)
                     CurrentAssemblyName = ""
                 Else
-                    File.Copy(OldAssemblyName, NewAssemblyName)
+                    File.Copy(OldAssemblyName, NewAssemblyName, Overwrite)
                     If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Reporting_created_successfully, NewAssemblyName), True)
                     CurrentAssemblyName = NewAssemblyName
                 End If
@@ -245,7 +248,7 @@ Public Class SolidWorksGeneration
                 CurrentAssemblyName = NewAssemblyName
             End If
         Catch ex As Exception
-            If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Reporting_could_not_be_created, NewAssemblyName, ex.Message), True)
+            If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Reporting_could_not_be_created, NewAssemblyName, ex.Message), False)
             CurrentAssemblyName = ""
         End Try
         Return CurrentAssemblyName
@@ -439,7 +442,7 @@ Public Class SolidWorksGeneration
 
                 'Now check to see if the sub-assembly name is actually an expected file.  It may have an asterix in front
                 'or both an asterix in front of it and behind it.  The ConfigString is the name of the configuration
-                If MySub.Value.Substring(0, 1) = "*" Then
+                If MySub.Value.StartsWith("*") Then
                     If MySub.Value.Substring(MySub.Value.Length - 1, 1) = "*" Then
                         ConfigString = MySub.Value.Substring(1, MySub.Value.Length - 2) & " " & MySub.AssemblyType
                     Else
@@ -541,6 +544,7 @@ Public Class SolidWorksGeneration
 
 
         Dim DrawingOpen As Boolean
+        Dim DrawingFailed As Boolean
         Try
 
             'Changed logic here such that we determine the drawing suffix here not at source.
@@ -596,18 +600,30 @@ Public Class SolidWorksGeneration
                         Select Case MyCadApp.OpenFile(strNewDrawingFileName)
                             Case SolidWorksApplication.FileOpenErrors.FileNotFound
                                 If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Reporting_Unable_to_locate_the_file_The_file_is_not_loaded_or_the_referenced_file_that_is_component_is_suppressed, strNewDrawingFileName), False)
-                                ' Returning here stops the loop, so drawings after this one are
-                                ' not created.
-                                Return False
+                                ' This drawing's entry is ended here and the loop goes on to the
+                                ' next drawing.
+                                If Not MyReport Is Nothing Then MyReport.WriteEndProcess(False)
+                                DrawingOpen = False
+                                DrawingFailed = True
+                                Continue For
                             Case SolidWorksApplication.FileOpenErrors.FutureVersion
                                 If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Reporting_Document_being_opened_is_of_a_future_version, strNewDrawingFileName), False)
-                                Return False
+                                If Not MyReport Is Nothing Then MyReport.WriteEndProcess(False)
+                                DrawingOpen = False
+                                DrawingFailed = True
+                                Continue For
                             Case SolidWorksApplication.FileOpenErrors.IncorrectFileType
                                 If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Reporting_The_file_being_opened_is_not_a_SolidWorks_File, strNewDrawingFileName), False)
-                                Return False
+                                If Not MyReport Is Nothing Then MyReport.WriteEndProcess(False)
+                                DrawingOpen = False
+                                DrawingFailed = True
+                                Continue For
                             Case SolidWorksApplication.FileOpenErrors.UnknownError
                                 If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Reporting_An_Unknown_Error_Occurred_Whilst_Opening_This_File, strNewDrawingFileName), False)
-                                Return False
+                                If Not MyReport Is Nothing Then MyReport.WriteEndProcess(False)
+                                DrawingOpen = False
+                                DrawingFailed = True
+                                Continue For
                             Case SolidWorksApplication.FileOpenErrors.Success
                                 If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Reporting_File_Opened_Successfully, strNewDrawingFileName), True)
                         End Select
@@ -635,7 +651,7 @@ Public Class SolidWorksGeneration
 
             Next
 
-            Return True
+            Return Not DrawingFailed
         Catch ex As Exception
             If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Reporting_An_error_occurred_in_Drawing_creation, ex.Message), False)
             If DrawingOpen Then
@@ -679,7 +695,7 @@ Public Class SolidWorksGeneration
                     End If
                 Else
                     If Report Then
-                        If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Reporting_The_file_was_NOT_replaced_with_the_file, strOldAssemblyFileName, strNewAssemblyFileName), True)
+                        If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(String.Format(Reporting_The_file_was_NOT_replaced_with_the_file, strOldAssemblyFileName, strNewAssemblyFileName), False)
                     End If
                 End If
 

@@ -119,6 +119,12 @@ Public Class RunTests
             Dim again As TreeNode = Create(f, "150", "B2").tvwReporting.Nodes(0)
             Assert.StartsWith(Path.Combine(f.Folder, "Frame B2.sldasm"), again.Text)
             Assert.Equal(1, again.Nodes.Count)
+
+            ' A part whose file is already there is not made again, and its step ends there.
+            File.Copy(Path.Combine(f.Folder, "Pin.sldprt"), Path.Combine(f.Folder, "Pin B3.sldprt"))
+            f.Current(Of ReportPage)().btnEdit.PerformClick()
+            Dim frame As TreeNode = Create(f, "150", "B3").tvwReporting.Nodes(0)
+            Assert.Contains(frame.Nodes.Cast(Of TreeNode)(), Function(n) n.Text = "Dimension Gap (D1@Distance1) set to 15")
         End Using
     End Sub
 
