@@ -42,6 +42,10 @@ Public Class SolidWorksHelper
         ' Only the redrawn bitmap is returned, so the source image is disposed here.
         featureImage.Dispose()
         featureImage = newImage
+      Else
+        Dim copiedImage As Drawing.Image = New Drawing.Bitmap(featureImage)
+        featureImage.Dispose()
+        featureImage = copiedImage
       End If
     End Using
     Return featureImage
