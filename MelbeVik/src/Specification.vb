@@ -157,7 +157,9 @@ Public Class Specification
         ' "*Left" gives "C:\M\Left.x", and "Left" gives "C:\M\Frame Left.x".
         If DrivenPart.ChangeSuffix.Length > 0 AndAlso DrivenPart.ChangeSuffix.Chars(0) = Microsoft.VisualBasic.ChrW(42) Then
             DrivenPart.NewFileName = Path.GetDirectoryName(DrivenPart.AssemblyFileName)
-            If DrivenPart.ChangeSuffix.Substring(DrivenPart.ChangeSuffix.Length - 1, 1) = "*" Then
+            If DrivenPart.ChangeSuffix.Length = 1 Then
+                DrivenPart.NewFileName = Path.Combine(DrivenPart.NewFileName, CurrentProject) & Ext
+            ElseIf DrivenPart.ChangeSuffix.Substring(DrivenPart.ChangeSuffix.Length - 1, 1) = "*" Then
                 DrivenPart.NewFileName = Path.Combine(DrivenPart.NewFileName, DrivenPart.ChangeSuffix.Substring(1, DrivenPart.ChangeSuffix.Length - 2) & " " & CurrentProject)
                 DrivenPart.NewFileName = DrivenPart.NewFileName & Ext
             Else
@@ -254,6 +256,7 @@ Public Class Specification
         While (enumerator.MoveNext())
             dictionaryItem = CType(enumerator.Current, DictionaryEntry)
             formula = CStr(dictionaryItem.Key)
+            result = String.Empty
             Try
                 result = engine.CalculationEngine.Calculate(formula.Replace(Microsoft.VisualBasic.ChrW(126), Microsoft.VisualBasic.ChrW(34)), hasSubstitutions, invalidFormulaString)
             Catch comException As Runtime.InteropServices.COMException
