@@ -45,6 +45,7 @@ Public Class TheTreeViewThatWorks
                 mClickedNode.Expand()
             End If
         End If
+        mClickedNode = Nothing
 
     End Sub
 
