@@ -96,16 +96,18 @@ Friend Class Wizard
     End Function
 
     ''' <summary>
-    ''' Only a disabled current group matters. Setting the index to 0 does not call Activate, so no
-    ''' WizardStepGroupActivated is raised for group 0.
+    ''' Only a disabled current group matters. The first enabled group is activated through Activate,
+    ''' so WizardStepGroupActivated is raised for it.
     ''' </summary>
     Friend Sub InternalNotifyGroupDisabled(ByVal source As WizardStepGroup)
 
         If mGroups.IndexOf(source) = mGroupIndex Then
             'Reinitialise the current group
-            mGroupIndex = 0
-            'If the current group has no enabled steps then MoveNext
-            If Not mGroups(mGroupIndex).IsEnabled Then MoveNext()
+            mGroupIndex = -1
+            'Activate the first group that has enabled steps
+            For I = 0 To mGroups.Count - 1
+                If mGroups(I).IsEnabled AndAlso mGroups(I).Activate Then Exit For
+            Next
         End If
 
     End Sub
