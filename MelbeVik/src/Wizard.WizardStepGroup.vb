@@ -115,10 +115,10 @@ Partial Class Wizard
                     [step].Deactivate()
                 Next
 
-                'Activate the first step
-                mStepIndex = 0
+                'Activate the first enabled step
+                mStepIndex = mSteps.FindIndex(Function(stp) stp.IsEnabled)
                 ' The result comes from the wizard: False when this group is already the current
-                ' group, even though its steps were just reset to index 0.
+                ' group, even though its steps were just reset to the first enabled step.
                 mSteps(mStepIndex).Activate()
 
                 'Notify the wizard of the activation of this group
@@ -139,17 +139,17 @@ Partial Class Wizard
             'Iterate from the next step index, and move to the next enabled step and return true
             For I As Integer = mStepIndex + 1 To mSteps.Count - 1
                 'If the next step is visited, or if the next step is enabled and contains the next step then move the wizard
-                If Not mSteps(I).IsVisited OrElse mSteps(I).IsEnabled AndAlso mSteps(I).HasNextStep Then
+                If mSteps(I).IsVisited OrElse mSteps(I).IsEnabled AndAlso mSteps(I).HasNextStep Then
 
-                    'Can move to a step in the current group, so disable it
-                    mSteps(mStepIndex).Disable()
                     'If returning an instruction to move then return false
                     If GetCurrentStep().NotifyMovingNext() = MoveResult.Cancelled Then Return MoveResult.Cancelled
+                    'Can move to a step in the current group, so disable it
+                    mSteps(mStepIndex).Disable()
                     'Update the index, activate the new step and return true
                     mStepIndex = I
                     ' mStepIndex changes only after NotifyMovingNext, so GetCurrentStep above
                     ' still returned the old step; on Cancelled the index stays on that step,
-                    ' which is already disabled.
+                    ' which is left enabled.
                     mSteps(mStepIndex).Activate()
                     Return MoveResult.Success
                 End If
