@@ -99,7 +99,11 @@ Public Class XpressInputs
             ' Inserts take the assembly from the input itself, while the update above is limited
             ' by mProjectName.
             InsertQuery.AddValue("AssemblyName", Input.AssemblyName)
-            InsertQuery.AddValue("InputName", Input.InputName)
+            If NewName = "" Then
+                InsertQuery.AddValue("InputName", Input.InputName)
+            Else
+                InsertQuery.AddValue("InputName", NewName)
+            End If
             InsertQuery.AddValue("Order", Input.Order)
             InsertQuery.AddValue("VariableType", InputTypeToString(Input.InputType))
             InsertQuery.AddValue("Required", Input.Required)
@@ -112,6 +116,8 @@ Public Class XpressInputs
             mGroup.DbExecute(InsertQuery.ToString("XpressInputData"))
 
         End If
+
+        Return True
 
     End Function
 
