@@ -100,7 +100,7 @@ Public Class FormRunner
             mProjectName = Value
             ' The title is hidden for both Nothing and an empty name.
             lblProjectTitle.Visible = (Not String.IsNullOrEmpty(mProjectName))
-            If lblProjectTitle.Visible Then
+            If Not String.IsNullOrEmpty(mProjectName) Then
                 lblProjectTitle.Text = mProjectName
             End If
         End Set
