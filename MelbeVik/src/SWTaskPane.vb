@@ -1085,7 +1085,7 @@ Partial Public Class SWTaskPane
                 Case SolidWorksApplication.FileOpenErrors.IncorrectFileType
                     ReportWriter.WriteUpdateProcess(String.Format(Strings.Reporting_The_file_being_opened_is_not_a_SolidWorks_File, NewDrivePart.NewFileName), False)
                 Case SolidWorksApplication.FileOpenErrors.UnknownError
-                    ReportWriter.WriteUpdateProcess(String.Format(Strings.Reporting_An_Unknown_Error_Occurred_Whilst_Opening_This_File, NewDrivePart.NewFileName), True)
+                    ReportWriter.WriteUpdateProcess(String.Format(Strings.Reporting_An_Unknown_Error_Occurred_Whilst_Opening_This_File, NewDrivePart.NewFileName), False)
                 Case SolidWorksApplication.FileOpenErrors.Success
                     ReportWriter.WriteUpdateProcess(String.Format(Strings.Reporting_File_Opened_Successfully, NewDrivePart.NewFileName), True)
             End Select
