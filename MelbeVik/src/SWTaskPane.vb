@@ -792,25 +792,25 @@ Partial Public Class SWTaskPane
     ''' control.InputName.
     ''' </summary>
     Friend Function UpdateFormControl(ByVal control As XpressInput, ByVal originalName As String) As Boolean
-        Dim TempControl As XpressInput
+        Dim storedInput As XpressInput
 
         If originalName = control.InputName Then
-            TempControl = Me.Engine.Group(mProjectModel).GetInput(originalName)
+            storedInput = Me.Engine.Group(mProjectModel).GetInput(originalName)
         Else
             If Me.Engine.Group(mProjectModel).AlreadyExists(control.InputName) Then
                 GlobalizationHelper.Show(Strings.ctlForm_InputAlreadyExists, "QuadeFenXpress", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
             End If
-            TempControl = Me.Engine.Group(mProjectModel).GetInput(originalName)
+            storedInput = Me.Engine.Group(mProjectModel).GetInput(originalName)
         End If
 
-        TempControl.InputType = control.InputType
-        TempControl.ListData = control.ListData
-        TempControl.Required = control.Required
-        TempControl.Increment = control.Increment
-        TempControl.MaximumValue = control.MaximumValue
-        TempControl.MinimumValue = control.MinimumValue
-        Me.Engine.Group(mProjectModel).Save(TempControl, originalName, control.InputName)
+        storedInput.InputType = control.InputType
+        storedInput.ListData = control.ListData
+        storedInput.Required = control.Required
+        storedInput.Increment = control.Increment
+        storedInput.MaximumValue = control.MaximumValue
+        storedInput.MinimumValue = control.MinimumValue
+        Me.Engine.Group(mProjectModel).Save(storedInput, originalName, control.InputName)
         Me.mListInputsStep.GetStep(False).PopulateInputList(Me.Engine)
         Return True
     End Function
