@@ -774,7 +774,7 @@ Partial Friend Class CapturePage
 
         Dim Component As Component = ComponentIn
         Dim ComponentCount As Integer
-        Dim TempIndex As Integer
+        Dim enlistedIndex As Integer
         Dim Skip As Boolean
 
         If Component Is Nothing Then
@@ -819,35 +819,35 @@ Partial Friend Class CapturePage
                     If ComponentCount = 0 Then
                         Skip = False
                     Else
-                        For TempIndex = 0 To AssemblyIn.ChildrenCount - 1
-                            If AssemblyIn.AssemblyChildren(TempIndex).AssemblyName = ChildName Then
+                        For enlistedIndex = 0 To AssemblyIn.ChildrenCount - 1
+                            If AssemblyIn.AssemblyChildren(enlistedIndex).AssemblyName = ChildName Then
                                 Skip = True
                                 Exit For
                             End If
-                        Next TempIndex
+                        Next enlistedIndex
                     End If
 
                     If Skip = False Then
                         'If this child has not been enlisted yet, then enlist it
 
-                        Dim tempSWChild As New SolidWorksAssembly(ChildName)
-                        tempSWChild.AssemblyFileName = MySWChild.GetPathName
+                        Dim newChild As New SolidWorksAssembly(ChildName)
+                        newChild.AssemblyFileName = MySWChild.GetPathName
                         ' The capture path joins names with "|". For example, root "Frame", child
                         ' "Arm", grandchild "Pin" gives "Frame|Arm|Pin". The tree's FullPath uses
                         ' "\" instead.
-                        If IsThisAQuadeFenPart(tempSWChild.AssemblyFileName, ParentPath & "|" & ChildName) = True Then
-                            tempSWChild.IsSelected = True
+                        If IsThisAQuadeFenPart(newChild.AssemblyFileName, ParentPath & "|" & ChildName) = True Then
+                            newChild.IsSelected = True
                         Else
-                            tempSWChild.IsSelected = False
+                            newChild.IsSelected = False
                         End If
-                        tempSWChild.NotInSolidWorks = False
-                        AssemblyIn.AddChild(tempSWChild)
+                        newChild.NotInSolidWorks = False
+                        AssemblyIn.AddChild(newChild)
 
                         ' Each child gets its own drive part, opened for sub-assemblies, so its
                         ' stored sub-assemblies can be reconciled at the next level down.
                         Dim sldDW As PartInformation.DrivePart = mGroup.GetDrivePart(ChildName, PartInformation.DrivePart.OpenStyle.SubAssemblies, "")
 
-                        TraverseAssy(MySWChild, tempSWChild, tempSWChild.AssemblyName, ParentPath & "|" & ChildName, sldDW)
+                        TraverseAssy(MySWChild, newChild, newChild.AssemblyName, ParentPath & "|" & ChildName, sldDW)
                         ComponentCount = ComponentCount + 1
 
                     End If
@@ -2087,10 +2087,10 @@ ExitChecks:
     Friend Sub PopulateDrawingList()
         DrawAndConfigPane.Clear()
 
-        For Each TempDriveDrawing As PartInformation.DriveDrawing In mGroup.GetDrawings(mCurrentDrivePart)
-            If TempDriveDrawing.DrawingFileName <> "" Then
+        For Each driveDrawing As PartInformation.DriveDrawing In mGroup.GetDrawings(mCurrentDrivePart)
+            If driveDrawing.DrawingFileName <> "" Then
                 ' When several drawings are stored, the last non-empty file name is the one shown.
-                DrawAndConfigPane.DrawingFileName = TempDriveDrawing.DrawingFileName
+                DrawAndConfigPane.DrawingFileName = driveDrawing.DrawingFileName
             End If
         Next
 
