@@ -182,29 +182,29 @@ Public Class PartInfo
                     Dim AssemblyType As String = MelbeVik.Helpers.Data.DatabaseUtil.DStr(.Item("AssemblyType"))
                     'All components should be in the AssemblyType table
                     'This is all that is used for the mAssemblyDictionary dictionary, used to create DriveParts
-                    Dim tmpAssyTypeDetail As AssemblyTypeDetails
-                    tmpAssyTypeDetail = New AssemblyTypeDetails
-                    tmpAssyTypeDetail.AssemblyFileName = AssemblyFileName
+                    Dim assemblyDetails As AssemblyTypeDetails
+                    assemblyDetails = New AssemblyTypeDetails
+                    assemblyDetails.AssemblyFileName = AssemblyFileName
                     ' IsXpress runs up to three count queries per assembly row. Top-level
                     ' assemblies go through this twice per refresh, once for each dictionary.
-                    tmpAssyTypeDetail.XpressStatus = Me.IsXpress(AssemblyType)
-                    Select Case tmpAssyTypeDetail.XpressStatus
+                    assemblyDetails.XpressStatus = Me.IsXpress(AssemblyType)
+                    Select Case assemblyDetails.XpressStatus
                         Case XpressProjectComplete.Complete
-                            tmpAssyTypeDetail.IsProject = True
-                            tmpAssyTypeDetail.IsRunnable = True
+                            assemblyDetails.IsProject = True
+                            assemblyDetails.IsRunnable = True
                         Case XpressProjectComplete.IncompleteRule
-                            tmpAssyTypeDetail.IsProject = True
-                            tmpAssyTypeDetail.IsRunnable = False
+                            assemblyDetails.IsProject = True
+                            assemblyDetails.IsRunnable = False
                         Case XpressProjectComplete.NoInputs
                             ' In VB the first = assigns and the second compares, so this sets
                             ' IsProject to (TopLevelOnly OrElse IsTopLevel). An assembly with no
                             ' Xpress inputs still counts as a project when nothing lists it as a
                             ' child. During the top-level pass the OrElse short-circuits, so
                             ' IsTopLevel is not consulted while its dictionary is being rebuilt.
-                            tmpAssyTypeDetail.IsProject = TopLevelOnly = True OrElse Me.IsTopLevel(AssemblyType)
-                            tmpAssyTypeDetail.IsRunnable = False
+                            assemblyDetails.IsProject = TopLevelOnly = True OrElse Me.IsTopLevel(AssemblyType)
+                            assemblyDetails.IsRunnable = False
                     End Select
-                    CreateAssemblyDictionary.Item(AssemblyType) = tmpAssyTypeDetail
+                    CreateAssemblyDictionary.Item(AssemblyType) = assemblyDetails
                 End While
             End With
         End Using
@@ -391,11 +391,11 @@ Public Class PartInfo
             With objDataReader
                 While .Read
                     Dim ComponentName As String = MelbeVik.Helpers.Data.DatabaseUtil.DStr(.Item("ComponentName"))
-                    Dim tmpParamDetail As ParameterDetails
-                    tmpParamDetail = New ParameterDetails
-                    tmpParamDetail.AssemblyType = ComponentName
-                    tmpParamDetail.PrettyName = MelbeVik.Helpers.Data.DatabaseUtil.DStr(.Item("PrettyName"))
-                    tmpParamDetail.ParameterName = MelbeVik.Helpers.Data.DatabaseUtil.DStr(.Item("Parameter"))
+                    Dim paramDetails As ParameterDetails
+                    paramDetails = New ParameterDetails
+                    paramDetails.AssemblyType = ComponentName
+                    paramDetails.PrettyName = MelbeVik.Helpers.Data.DatabaseUtil.DStr(.Item("PrettyName"))
+                    paramDetails.ParameterName = MelbeVik.Helpers.Data.DatabaseUtil.DStr(.Item("Parameter"))
 
                     Dim type As String = MelbeVik.Helpers.Data.DatabaseUtil.DStr(.Item("ParameterType"))
                     ' The parameter types map as follows: Configuration only sets a flag, Input
@@ -408,17 +408,17 @@ Public Class PartInfo
                             If Me.mDimensionDictionary.ContainsKey(ComponentName) = False Then
                                 Me.mDimensionDictionary.Item(ComponentName) = New List(Of ParameterDetails)
                             End If
-                            Me.mDimensionDictionary.Item(ComponentName).Add(tmpParamDetail)
+                            Me.mDimensionDictionary.Item(ComponentName).Add(paramDetails)
                         Case "Feature"
                             If Me.mFeatureDictionary.ContainsKey(ComponentName) = False Then
                                 Me.mFeatureDictionary.Item(ComponentName) = New List(Of ParameterDetails)
                             End If
-                            Me.mFeatureDictionary.Item(ComponentName).Add(tmpParamDetail)
+                            Me.mFeatureDictionary.Item(ComponentName).Add(paramDetails)
                         Case "Custom"
                             If Me.mCustomPropertyDictionary.ContainsKey(ComponentName) = False Then
                                 Me.mCustomPropertyDictionary.Item(ComponentName) = New List(Of ParameterDetails)
                             End If
-                            Me.mCustomPropertyDictionary.Item(ComponentName).Add(tmpParamDetail)
+                            Me.mCustomPropertyDictionary.Item(ComponentName).Add(paramDetails)
 
                     End Select
                 End While
