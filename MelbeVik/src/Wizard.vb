@@ -106,7 +106,7 @@ Friend Class Wizard
             mGroupIndex = -1
             'Activate the first group that has enabled steps
             For I = 0 To mGroups.Count - 1
-                If mGroups(I).IsEnabled AndAlso mGroups(I).Activate Then Exit For
+                If mGroups(I).Activate Then Exit For
             Next
         End If
 
