@@ -1062,11 +1062,14 @@ Partial Public Class SWTaskPane
             End If
         Next
 
-        ' One bad file name is enough to stop the run. The report is closed as failed and nothing
-        ' is generated or opened.
+        ' One bad file name is enough to stop the run. The report is closed as failed, nothing
+        ' is generated or opened, and the capture page is enabled again.
         If Not DoGeneration Then
             ReportWriter.WriteEndProcess(False)
             Me.mReportStep.GetStep(True).ReportDetails = ReportWriter
+            If Me.mCaptureStep.GetStep(False) IsNot Nothing Then
+                Me.mCaptureStep.GetStep(False).IsDisabled = False
+            End If
             Return
         End If
 

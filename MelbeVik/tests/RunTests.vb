@@ -149,6 +149,8 @@ Public Class RunTests
             report = Create(f, "150", "C/3")
             Assert.Equal({1, 1, 1, 1}, Lines(report.tvwReporting.Nodes(0)).Select(Function(n) n.ImageIndex))
             Assert.False(Directory.GetFiles(f.Folder, "*3*").Any())
+            ' The capture page listens to the host again.
+            Assert.False(DirectCast(f.Pane.mCaptureGroup.GetCurrentStep().GetStepUntyped(False), CapturePage).IsDisabled)
 
             report.btnFinish.PerformClick()
             Assert.Equal(2, f.Current(Of RunSelectProjectPage)().lsvModelList.Items.Count)
