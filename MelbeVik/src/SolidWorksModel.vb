@@ -122,6 +122,7 @@ Partial Public Class SolidWorksModel
                     If ConfigFound Then
 
                         WasSuccessful = MyModelDoc.ShowConfiguration2(MyConfigName)
+                        ReturnValue = WasSuccessful
 
                         If Not MyReport Is Nothing Then
 
@@ -287,8 +288,7 @@ Partial Public Class SolidWorksModel
     End Function
 
     ''' <summary>
-    ''' Only an exception counts as failure here. Save3 fills in Errors and Warnings, but
-    ''' neither is examined before success is reported.
+    ''' An exception, or Save3 returning False, counts as failure. Warnings are not examined.
     ''' </summary>
     Public Function SaveModel(ByRef MyReport As Reporting.XMLProcessReportWriter) As Boolean
 
@@ -300,7 +300,10 @@ Partial Public Class SolidWorksModel
             ' ForceRebuild3(True) rebuilds only the top level. RebuildModel and
             ' SaveTopLevelModel pass False, which rebuilds subcomponents as well.
             MyModelDoc.ForceRebuild3(True)
-            MyModelDoc.Save3(swSaveAsOptions_e.swSaveAsOptions_Silent, Errors, Warnings)
+            If Not MyModelDoc.Save3(swSaveAsOptions_e.swSaveAsOptions_Silent, Errors, Warnings) Then
+                If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(Strings.Reporting_File_save_operation_failed, False)
+                Return False
+            End If
 
             If Not MyReport Is Nothing Then
 
@@ -365,7 +368,10 @@ Partial Public Class SolidWorksModel
 
         Try
 
-            MyModelDoc.SaveAs4(WhichFileName, 0, swSaveAsOptions_e.swSaveAsOptions_Silent, Errors, Warnings)
+            If Not MyModelDoc.SaveAs4(WhichFileName, 0, swSaveAsOptions_e.swSaveAsOptions_Silent, Errors, Warnings) Then
+                If Not MyReport Is Nothing Then MyReport.WriteUpdateProcess(Strings.Reporting_File_save_operation_failed, False)
+                Return False
+            End If
 
             If Not MyReport Is Nothing Then
 
