@@ -112,6 +112,10 @@ Namespace Windows.Themes
     End Function
     <DllImportAttribute("user32.dll", CharSet:=CharSet.Unicode)> Private Shared Function GetWindowDC(ByVal hWnd As IntPtr) As IntPtr
     End Function
+    <DllImportAttribute("user32.dll", CharSet:=CharSet.Unicode)> Private Shared Function ReleaseDC(ByVal hWnd As IntPtr, ByVal hDc As IntPtr) As Integer
+    End Function
+    <DllImportAttribute("gdi32.dll", CharSet:=CharSet.Unicode)> Private Shared Function DeleteObject(ByVal hGdiObj As IntPtr) As Boolean
+    End Function
 
     Private Const TEXT_OFFSET As Integer = 6
     Private Const S_OK As Integer = 0
@@ -247,8 +251,10 @@ Namespace Windows.Themes
       RectBounds.Right = Left + Width
       RectBounds.Bottom = Top + Height
       If DrawThemeIcon(ptrThemeHandle, hDc, PartId, StateId, RectBounds, IconList.Handle, Index) = S_OK Then
+        ReleaseDC(objControl.Handle, hDc)
         Return True
       Else
+        ReleaseDC(objControl.Handle, hDc)
         Return False
       End If
 
@@ -272,18 +278,18 @@ Namespace Windows.Themes
       ptrDc = GetWindowDC(objControl.Handle)
 
       If dX >= 0 Then
-        AcRect.Top = dY + TEXT_OFFSET
+        AcRect.Left = dX + TEXT_OFFSET
         AcRect.Right = objControl.Width - TEXT_OFFSET
       Else
-        AcRect.Top = TEXT_OFFSET
+        AcRect.Left = TEXT_OFFSET
         AcRect.Right = objControl.Width + dX - TEXT_OFFSET
       End If
 
       If dY >= 0 Then
-        AcRect.Left = dX + TEXT_OFFSET
+        AcRect.Top = dY + TEXT_OFFSET
         AcRect.Bottom = objControl.Height - TEXT_OFFSET
       Else
-        AcRect.Left = TEXT_OFFSET
+        AcRect.Top = TEXT_OFFSET
         AcRect.Bottom = objControl.Height + dY - TEXT_OFFSET
       End If
       ' Nothing becomes an empty string so Text.Length below does not throw.
@@ -315,12 +321,16 @@ Namespace Windows.Themes
       ptrNewFont = objControl.Font.ToHfont()
       ptrOldFont = SelectObject(ptrDc, ptrNewFont)
       ' The old font is selected back on both outcomes, so the DC keeps the font it had before
-      ' this call.
+      ' this call; then the new font and the DC are released.
       If DrawThemeText(ptrThemeHandle, ptrDc, PartId, StateId, Text, Text.Length, Alignment, 0, AcRect) = S_OK Then
         SelectObject(ptrDc, ptrOldFont)
+        DeleteObject(ptrNewFont)
+        ReleaseDC(objControl.Handle, ptrDc)
         Return True
       Else
         SelectObject(ptrDc, ptrOldFont)
+        DeleteObject(ptrNewFont)
+        ReleaseDC(objControl.Handle, ptrDc)
         Return False
       End If
 
@@ -340,7 +350,8 @@ Namespace Windows.Themes
       AcRect.Right = objControl.Width - 3
       AcRect.Bottom = objControl.Height - 3
 
-      Return DrawFocusRect(ptrDc, AcRect)
+      DrawFocus = DrawFocusRect(ptrDc, AcRect)
+      ReleaseDC(objControl.Handle, ptrDc)
     End Function
 
     Public Function GetSysColour(ByVal ColourId As Integer) As Drawing.Color
