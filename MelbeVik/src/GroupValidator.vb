@@ -14,6 +14,8 @@ Friend Class GroupValidator
         "SELECT Formula FROM OutputData WHERE Formula LIKE '%~%'"
         Private Const SQL_FIX_OD_TILDES As String = _
         "UPDATE OutputData SET Formula='{1}' WHERE Formula='{0}'"
+        ' The provider's error for a table that does not exist.
+        Private Const DB_E_NOTABLE As Integer = &H80040E37
 
         Private mConnection As IDbConnection
         Private mFixData As Boolean
@@ -111,6 +113,8 @@ Friend Class GroupValidator
                         mSchema = dr.GetSchemaTable
                     End Using
                 Catch ex As System.Data.SqlClient.SqlException When ex.Errors.Count = 1 AndAlso ex.Errors(0).Number = 208
+                    mSchema = Nothing
+                Catch ex As System.Data.OleDb.OleDbException When ex.ErrorCode = DB_E_NOTABLE
                     mSchema = Nothing
                 End Try
                 If mSchema Is Nothing Then

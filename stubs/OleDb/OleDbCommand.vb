@@ -34,16 +34,10 @@ Namespace Global.System.Data.OleDb
             Return ExecuteReader(CommandBehavior.Default)
         End Function
 
-        ''' <summary>
-        ''' Asked only for the schema of a table that does not exist, this gives a reader with no
-        ''' schema, so that GroupValidator creates the table.
-        ''' </summary>
         Public Function ExecuteReader(ByVal behavior As CommandBehavior) As IDataReader Implements IDbCommand.ExecuteReader
             Try
                 mCommand.CommandText = ToSqlite(CommandText)
                 Return New OleDbDataReader(mCommand.ExecuteReader(behavior))
-            Catch ex As Mono.Data.Sqlite.SqliteException When (behavior And CommandBehavior.SchemaOnly) <> 0 AndAlso ex.Message.Contains("no such table")
-                Return New OleDbDataReader(Nothing)
             Catch ex As Mono.Data.Sqlite.SqliteException
                 Throw New OleDbException(ex.Message, ex)
             End Try

@@ -4,7 +4,6 @@ Namespace Global.System.Data.OleDb
     Public Class OleDbDataReader
         Implements IDataReader
 
-        ' Nothing for a table that does not exist (see OleDbCommand.ExecuteReader).
         Private mReader As Mono.Data.Sqlite.SqliteDataReader
 
         Friend Sub New(ByVal reader As Mono.Data.Sqlite.SqliteDataReader)
@@ -24,7 +23,6 @@ Namespace Global.System.Data.OleDb
         ''' 255 for memo.
         ''' </summary>
         Public Function GetSchemaTable() As DataTable Implements IDataReader.GetSchemaTable
-            If mReader Is Nothing Then Return Nothing
             Return mReader.GetSchemaTable()
         End Function
 
@@ -49,7 +47,7 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            If mReader IsNot Nothing Then mReader.Dispose()
+            mReader.Dispose()
         End Sub
 
         ' Not used by the add-in.
