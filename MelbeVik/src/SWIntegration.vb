@@ -208,7 +208,7 @@ Public Class SWIntegration
             DirectCast(iconPath, Object),
             If(IntegrationResources.CaptureTaskPaneTitle, ""))
 
-        If Environment.Is64BitOperatingSystem Then
+        If Environment.Is64BitProcess Then
             mTaskpaneView.DisplayWindowFromHandlex64(mTaskpaneNative.Handle.ToInt64())
         Else
             mTaskpaneView.DisplayWindowFromHandle(mTaskpaneNative.Handle.ToInt32())
