@@ -164,13 +164,12 @@ Partial Class Wizard
         End Function
 
         ''' <summary>
-        ''' Fires on step 0 only when this group is the wizard's current group, and before the
-        ''' wizard tries any later group.
+        ''' Fires on step 0 only when this group is the wizard's current group and its last one.
         ''' </summary>
         Private Sub RaiseOnWizardFinishing()
 
             'Only raise the event of the first step in the last group
-            If mParent.GetCurrentGroup Is Me Then mSteps(0).InternalOnWizardFinishing()
+            If mParent.GetCurrentGroup Is Me AndAlso mParent.mGroups(mParent.mGroups.Count - 1) Is Me Then mSteps(0).InternalOnWizardFinishing()
 
         End Sub
 
