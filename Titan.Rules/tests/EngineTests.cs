@@ -174,6 +174,7 @@ public class EngineTests
     [InlineData("Text(1234.567,\"#,##0.0\")", "1,234.6")]
     [InlineData("Text(-1234.5,\"#,##0.00\")", "-1,234.50")]
     [InlineData("Text(2.75,\"# ?/?\")", "2 3/4")]
+    [InlineData("Text(1.07,\"# ?/???\")", "1 7/100")]
     public void TextKeepsTheWholePartOfNumberFormats(string rule, string expected)
     {
         Assert.Equal(expected, NewEngine().GlobalScope.Calculate(rule));

@@ -1253,7 +1253,7 @@ namespace Titan.Rules.Common
 
                     if (decimZero > 0)
                     {
-                        numerator = decimZero * denominator;
+                        numerator = Math.Round(decimZero * denominator);
 
                         //Simplify
                         double gcf = GetGreatestCommonFactor(numerator, denominator);
