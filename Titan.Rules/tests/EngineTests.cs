@@ -175,6 +175,7 @@ public class EngineTests
     [InlineData("Text(-1234.5,\"#,##0.00\")", "-1,234.50")]
     [InlineData("Text(2.75,\"# ?/?\")", "2 3/4")]
     [InlineData("Text(1.07,\"# ?/???\")", "1 7/100")]
+    [InlineData("Text(0.0000000005,\"# ?/??????????\")", "1/2000000000")]
     public void TextKeepsTheWholePartOfNumberFormats(string rule, string expected)
     {
         Assert.Equal(expected, NewEngine().GlobalScope.Calculate(rule));

@@ -1470,17 +1470,18 @@ namespace Titan.Rules.Common
             if (compVal2 < 0)
                 compVal2 = -compVal2;
 
-            // Uses repeated subtraction, the subtraction form of Euclid's method. For 16 and 24
-            // the pairs run (16,8), (8,8), giving 8.
+            // Uses repeated subtraction, the subtraction form of Euclid's method, taking the smaller
+            // value away in one step as many times as leaves the larger above 0, so that twelve-digit
+            // values end quickly. For 16 and 24 the pairs run (16,8), (8,8), giving 8.
             while (true)
             {
                 if (compVal1 > compVal2)
                 {
-                    compVal1 = compVal1 - compVal2;
+                    compVal1 = compVal1 - compVal2 * Math.Ceiling(compVal1 / compVal2 - 1);
                 }
                 else if (compVal1 < compVal2)
                 {
-                    compVal2 = compVal2 - compVal1;
+                    compVal2 = compVal2 - compVal1 * Math.Ceiling(compVal2 / compVal1 - 1);
                 }
                 else
                 {
@@ -1572,9 +1573,9 @@ namespace Titan.Rules.Common
         /// Determine the denominator from decimal fraction
         /// </summary>
         /// <returns>{0.###} --> 1000</returns>
-        private static int GetDenominator(double fraction)
+        private static long GetDenominator(double fraction)
         {
-            int denominator = 1;
+            long denominator = 1;
 
             // Multiplies by 10 until the value is whole, rounding to 12 places at each step so
             // that binary noise cannot keep the loop going. For example, 0.125 takes three steps
