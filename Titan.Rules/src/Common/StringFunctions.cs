@@ -1255,8 +1255,8 @@ namespace Titan.Rules.Common
                     {
                         numerator = Math.Round(decimZero * denominator);
 
-                        //Simplify
-                        double gcf = GetGreatestCommonFactor(numerator, denominator);
+                        //Simplify, unless the denominator is fixed
+                        double gcf = numerPrecision.Length > 0 ? 1 : GetGreatestCommonFactor(numerator, denominator);
 
                         denominator = denominator / gcf;
                         numerator = numerator / gcf;
@@ -1269,7 +1269,7 @@ namespace Titan.Rules.Common
                         //
                         //   Therefore, now represent this value as the best "acceptable" fraction
                         //   allowable given the Format requirements.
-                        bool fromForm = ((int)(GetUnits(denominator)) <= expectedLength);
+                        bool fromForm = numerPrecision.Length > 0 || ((int)(GetUnits(denominator)) <= expectedLength);
 
 
                         if (!fromForm)
