@@ -1212,7 +1212,7 @@ namespace Titan.Rules.Common
                         {
                             denoEnd = pos;
                         }
-                        else if (numerBegin > 0 && fromFractionBar < 0)
+                        else if (numerBegin >= 0 && fromFractionBar < 0)
                         {
                             fromFractionBar = pos;
                         }
@@ -1279,6 +1279,9 @@ namespace Titan.Rules.Common
                             numerator = fraction[0];
                             denominator = fraction[1];
                         }
+
+                        // With nothing before the numerator, the whole part goes into it: 2.75 gives 11/4.
+                        if (numerBegin == 0) numerator += Math.Abs(Math.Truncate(value)) * denominator;
 
                         string multiDeno = format;
 
