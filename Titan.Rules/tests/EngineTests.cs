@@ -178,6 +178,7 @@ public class EngineTests
     [InlineData("Text(0.0000000005,\"# ?/??????????\")", "1/2000000000")]
     [InlineData("Text(2.5,\"# ?/8\")", "2 4/8")]
     [InlineData("Text(2.75,\"?/?\")", "11/4")]
+    [InlineData("Text(1/9,\"?/?\")", "1/9")]
     public void TextKeepsTheWholePartOfNumberFormats(string rule, string expected)
     {
         Assert.Equal(expected, NewEngine().GlobalScope.Calculate(rule));

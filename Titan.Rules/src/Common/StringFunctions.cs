@@ -1541,8 +1541,8 @@ namespace Titan.Rules.Common
             double minimize = 1.0;
 
             // Tries every denominator with exactly denoLimit digits, starting at 10^(denoLimit-1).
-            // For a limit of 2 this is 10 through 98. An exact match ends the search early.
-            for (double multiQuotent = Math.Pow(10, denoLimit - 1.0); multiQuotent < (Math.Pow(10, denoLimit) - 1.0); multiQuotent++)
+            // For a limit of 2 this is 10 through 99. An exact match ends the search early.
+            for (double multiQuotent = Math.Pow(10, denoLimit - 1.0); multiQuotent <= (Math.Pow(10, denoLimit) - 1.0); multiQuotent++)
             {
                 // Works out as round(decimalNumber * multiQuotent), the numerator nearest to the
                 // value for this denominator.
