@@ -179,6 +179,7 @@ public class EngineTests
     [InlineData("Text(2.5,\"# ?/8\")", "2 4/8")]
     [InlineData("Text(2.75,\"?/?\")", "11/4")]
     [InlineData("Text(1/9,\"?/?\")", "1/9")]
+    [InlineData("Text(\"2020-01-02 13:04:05\",\"mm:ss\")", "04:05")]
     public void TextKeepsTheWholePartOfNumberFormats(string rule, string expected)
     {
         Assert.Equal(expected, NewEngine().GlobalScope.Calculate(rule));

@@ -175,7 +175,7 @@ namespace Titan.Rules.Common
 
                                 // Keeps the minute context through a run of m's, so in "hh:mm"
                                 // both m's become minutes. An 'm' that does not follow an hour in
-                                // that way turns into 'M', the month.
+                                // that way turns into 'M', the month, unless seconds follow it.
                                 isTimeArgFound = (format.Length != (index2 + 1)) && (format[index2 + 1] == 'm' || format[index2 + 1] == 'M');
                             }
                             else
@@ -204,6 +204,15 @@ namespace Titan.Rules.Common
                         default:
                             tempFormat.Append(ch);
                             break;
+                    }
+                }
+
+                // Each recorded run of m's that a seconds specifier followed becomes minutes.
+                foreach (int minuteEnd in indexesToReplace)
+                {
+                    for (int minutePos = minuteEnd; minutePos >= 0 && (format[minutePos] == 'm' || format[minutePos] == 'M'); minutePos--)
+                    {
+                        tempFormat[minutePos] = 'm';
                     }
                 }
 
