@@ -180,6 +180,7 @@ public class EngineTests
     [InlineData("Text(2.75,\"?/?\")", "11/4")]
     [InlineData("Text(1/9,\"?/?\")", "1/9")]
     [InlineData("Text(\"2020-01-02 13:04:05\",\"mm:ss\")", "04:05")]
+    [InlineData("Text(\"2020-01-02 13:04:05\",\"h a/p\")", "1 P")]
     public void TextKeepsTheWholePartOfNumberFormats(string rule, string expected)
     {
         Assert.Equal(expected, NewEngine().GlobalScope.Calculate(rule));

@@ -99,9 +99,9 @@ namespace Titan.Rules.Common
                 var isTimeArgFound = false;
                 List<int> indexesToReplace = new List<int>();
                 // Worked out from the lower-cased copy made before the replacements above, so an
-                // "AM/PM" in any case still counts. When it is present, hours become the 12-hour
-                // 'h'; otherwise they become the 24-hour 'H'.
-                bool hasAmPm = formatLowerCase.Contains("am/pm");
+                // "AM/PM" or "A/P" in any case still counts. When either is present, hours become
+                // the 12-hour 'h'; otherwise they become the 24-hour 'H'.
+                bool hasAmPm = formatLowerCase.Contains("am/pm") || formatLowerCase.Contains("a/p");
 
                 // Upper-case D, Y and S are lowered because .NET date formats are case-sensitive.
                 // The case of h and m carries meaning and is settled by the rules below.
