@@ -495,7 +495,7 @@ public static class MathFunctions
 
     public static double Mod(double value, double divisor)
     {
-        return value % divisor;
+        return value - divisor * Math.Floor(value / divisor);
     }
 
     public static double Power(double value, double power)
