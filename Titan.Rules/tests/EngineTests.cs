@@ -215,6 +215,15 @@ public class EngineTests
         else Assert.Equal(expected, result);
     }
 
+    [Theory]
+    [InlineData(1, 2)]
+    [InlineData(-2, -1)]
+    public void RandBetweenGivesBothBounds(double bottom, double top)
+    {
+        var seen = Enumerable.Range(0, 200).Select(i => MathFunctions.RandBetween(bottom, top)).Distinct().OrderBy(v => v);
+        Assert.Equal(new[] { bottom, top }, seen);
+    }
+
     [Fact]
     public void TableFunctionsLookUpManagedTables()
     {

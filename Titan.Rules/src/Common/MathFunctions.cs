@@ -594,9 +594,9 @@ public static class MathFunctions
 
     public static double RandBetween(double bottom, double top)
     {
-        // The int cast truncates, so the result lies from the lower bound up to, but excluding,
-        // the upper bound.
-        return (int)(((Math.Max(bottom, top)) - Math.Min(bottom, top)) * (Rand()) + Math.Min(bottom, top));
+        // Rounding down over one more than the range gives each whole number from the lower bound
+        // up to and including the upper bound the same chance.
+        return Math.Floor(((Math.Max(bottom, top)) - Math.Min(bottom, top) + 1) * (Rand()) + Math.Min(bottom, top));
     }
 
     public static double MRound(double value, double multiple)
