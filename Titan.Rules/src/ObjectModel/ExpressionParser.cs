@@ -732,7 +732,8 @@ namespace Titan.Rules.ObjectModel
                     }
                     else
                     {
-                        return ParseResultOuter.Empty;
+                        parseContext.Errors.Add(new ExpressionError(ExpressionErrorType.ExpectedName, parseContext.TokenStream.StartIndex, parseContext.TokenStream.StartIndex));
+                        return ParseResultOuter.Fail;
                     }
                 #endregion
 
