@@ -263,6 +263,7 @@ public class EngineTests
     [InlineData("!")]
     [InlineData("1+!")]
     [InlineData("-!")]
+    [InlineData("!1")]
     [InlineData("IF(1)")]
     [InlineData("ANDALSO(TRUE)")]
     [InlineData("ORELSE(TRUE,TRUE,TRUE)")]

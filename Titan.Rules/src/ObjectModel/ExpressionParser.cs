@@ -724,9 +724,10 @@ namespace Titan.Rules.ObjectModel
  
                 #region !
 
-                // A leading '!' marks the following name as global.
+                // A leading '!' marks the following name as global. Anything else after it, or
+                // the end of the rule, reports ExpectedName as after any other '!'.
                 case ExpressionTokenType.SymScope:
-                    if (parseContext.TokenStream.Next())
+                    if (parseContext.TokenStream.Next() && parseContext.TokenStream.Type == ExpressionTokenType.NmRefName)
                     {
                         return ExpressionParser.NameResolve(parseContext, true);
                     }
