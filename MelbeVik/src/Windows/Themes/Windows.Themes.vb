@@ -10,8 +10,8 @@ Namespace Windows.Themes
     Private Const S_OK As Integer = 0
 
     ''' <summary>
-    ''' Buffers of 255 characters are passed as output strings. Returns Nothing when the call does
-    ''' not return S_OK.
+    ''' Buffers of 255 characters are passed as output strings, and the name is returned without
+    ''' the nulls after it. Returns Nothing when the call does not return S_OK.
     ''' </summary>
     Public Shared ReadOnly Property FileName() As String
       Get
@@ -19,7 +19,7 @@ Namespace Windows.Themes
         Dim ColourBuffer As String = New String(Chr(0), 255)
         Dim SizeBuffer As String = New String(Chr(0), 255)
         If GetCurrentThemeName(NameBuffer, 255, ColourBuffer, 255, SizeBuffer, 255) = S_OK Then
-          Return NameBuffer
+          Return NameBuffer.TrimEnd(Chr(0))
         Else
           Return vbNullString
         End If
