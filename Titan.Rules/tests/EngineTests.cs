@@ -190,6 +190,7 @@ public class EngineTests
     [InlineData("Sum(1,2,3)", 6.0)]
     [InlineData("Round(2.345,2)", 2.35)]
     [InlineData("Trunc(2.567,2)", 2.56)]
+    [InlineData("IsValidFileNameResult(\"*.exe\")", true)]
     [InlineData("Mod(-3,2)", 1.0)]
     [InlineData("Mod(3,-2)", -1.0)]
     [InlineData("Asind(0.5)", 30.0)]

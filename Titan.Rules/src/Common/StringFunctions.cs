@@ -941,13 +941,12 @@ namespace Titan.Rules.Common
 
                 //For *.ext
                 // - need to check for exactly "*.*", these values are not valid for paths
-                // - need to ensure extension doesn't exist for these "*" masks
                 if (fileName.Contains('.'))
                 {
                     string body = fileName.Substring(0, fileName.IndexOf('.'));
                     string tail = fileName.Substring(fileName.IndexOf('.') + 1);
 
-                    if (body.Equals("*") || tail.Equals("*"))
+                    if (body.Equals("*") && tail.Equals("*"))
                         return false;
                 }
             }
