@@ -190,6 +190,8 @@ public class EngineTests
     [InlineData("Sum(1,2,3)", 6.0)]
     [InlineData("Round(2.345,2)", 2.35)]
     [InlineData("Trunc(2.567,2)", 2.56)]
+    [InlineData("Ceiling(1.1,0.1)", 1.1)]
+    [InlineData("Floor(0.3,0.1)", 0.3)]
     [InlineData("IsValidFileNameResult(\"*.exe\")", true)]
     [InlineData("Mod(-3,2)", 1.0)]
     [InlineData("Mod(3,-2)", -1.0)]

@@ -349,13 +349,12 @@ public static class MathFunctions
             return double.NaN;
         }
 
-        double rvalue = significance;
-
-        // Steps by repeated addition, so the loop count grows with value divided by significance.
-        while (Math.Abs(value) > rvalue)
-        {
-            rvalue += Math.Abs(significance);
-        }
+        // Counts the steps by division. A quotient within 1e-15 of itself of a whole number is
+        // taken as that number, so binary error such as 1.1 / 0.1 giving 11.000000000000002 does
+        // not add a step.
+        double steps = Math.Abs(value / significance);
+        if (Math.Abs(steps - Math.Round(steps)) <= steps * 1e-15) steps = Math.Round(steps);
+        double rvalue = Math.Ceiling(steps) * Math.Abs(significance);
 
         if (value < 0)
         {
@@ -381,15 +380,11 @@ public static class MathFunctions
             return double.NaN;
         }
 
-        // Steps past the magnitude, then backs off one step; 7 with significance 2 reaches 8, then
-        // gives 6.
-        double rvalue = 0;
-        while (Math.Abs(value) >= rvalue)
-        {
-            rvalue += Math.Abs(significance);
-        }
-
-        rvalue -= Math.Abs(significance);
+        // Counts whole steps by division; 7 with significance 2 gives 3 steps, so 6. As in Ceiling,
+        // a quotient such as 0.3 / 0.1 giving 2.9999999999999996 is taken as the whole number.
+        double steps = Math.Abs(value / significance);
+        if (Math.Abs(steps - Math.Round(steps)) <= steps * 1e-15) steps = Math.Round(steps);
+        double rvalue = Math.Floor(steps) * Math.Abs(significance);
 
         if (value < 0)
         {
