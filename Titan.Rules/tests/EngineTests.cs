@@ -192,6 +192,8 @@ public class EngineTests
     [InlineData("Trunc(2.567,2)", 2.56)]
     [InlineData("Ceiling(1.1,0.1)", 1.1)]
     [InlineData("Floor(0.3,0.1)", 0.3)]
+    [InlineData("Trunc(3000000000)", 3000000000.0)]
+    [InlineData("IsOdd(3000000001)", true)]
     [InlineData("IsValidFileNameResult(\"*.exe\")", true)]
     [InlineData("Mod(-3,2)", 1.0)]
     [InlineData("Mod(3,-2)", -1.0)]

@@ -432,14 +432,13 @@ public static class MathFunctions
 
     public static bool IsOdd(double value)
     {
-        // The int cast truncates, so 3.7 counts as odd; values beyond int range give an
-        // unspecified cast result.
-        return (int)value % 2 != 0;
+        // The value is truncated, so 3.7 counts as odd.
+        return Math.Truncate(value) % 2 != 0;
     }
 
     public static bool IsEven(double value)
     {
-        return (int)value % 2 == 0;
+        return Math.Truncate(value) % 2 == 0;
     }
 
     public static double Exp(double value)
@@ -575,9 +574,8 @@ public static class MathFunctions
 
     public static double Trunc(double value)
     {
-        // Casting to int truncates toward zero, and values outside int range give an unspecified
-        // result.
-        return Math.Round((double)(int)value, 12);
+        // Truncates toward zero over the whole double range.
+        return Math.Round(Math.Truncate(value), 12);
     }
 
     public static double Trunc(double value, double digits)
