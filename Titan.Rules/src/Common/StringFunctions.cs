@@ -1393,7 +1393,7 @@ namespace Titan.Rules.Common
                         NumberDecimalDigits = decimalLength
                     };
 
-                    string decimalValue = Math.Round(Math.Abs(value - ((int)value)), decimalLength).ToString("N", dataFormat);
+                    string decimalValue = Math.Round(Math.Abs(value - Math.Truncate(value)), decimalLength).ToString("N", dataFormat);
 
                     if (decimalValue != "0")
                     {
