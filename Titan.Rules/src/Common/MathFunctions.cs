@@ -349,12 +349,7 @@ public static class MathFunctions
             return double.NaN;
         }
 
-        // Counts the steps by division. A quotient within 1e-15 of itself of a whole number is
-        // taken as that number, so binary error such as 1.1 / 0.1 giving 11.000000000000002 does
-        // not add a step.
-        double steps = Math.Abs(value / significance);
-        if (Math.Abs(steps - Math.Round(steps)) <= steps * 1e-15) steps = Math.Round(steps);
-        double rvalue = Math.Ceiling(steps) * Math.Abs(significance);
+        double rvalue = Math.Ceiling(Steps(value, significance)) * Math.Abs(significance);
 
         if (value < 0)
         {
@@ -380,17 +375,23 @@ public static class MathFunctions
             return double.NaN;
         }
 
-        // Counts whole steps by division; 7 with significance 2 gives 3 steps, so 6. As in Ceiling,
-        // a quotient such as 0.3 / 0.1 giving 2.9999999999999996 is taken as the whole number.
-        double steps = Math.Abs(value / significance);
-        if (Math.Abs(steps - Math.Round(steps)) <= steps * 1e-15) steps = Math.Round(steps);
-        double rvalue = Math.Floor(steps) * Math.Abs(significance);
+        // 7 with significance 2 gives 3 whole steps, so 6.
+        double rvalue = Math.Floor(Steps(value, significance)) * Math.Abs(significance);
 
         if (value < 0)
         {
             return rvalue * -1;
         }
         return rvalue;
+    }
+
+    // The number of significance steps in the value, by division. A quotient within 1e-15 of
+    // itself of a whole number is taken as that number, so binary error such as 1.1 / 0.1 giving
+    // 11.000000000000002, or 0.3 / 0.1 giving 2.9999999999999996, neither adds nor loses a step.
+    private static double Steps(double value, double significance)
+    {
+        double steps = Math.Abs(value / significance);
+        return Math.Abs(steps - Math.Round(steps)) <= steps * 1e-15 ? Math.Round(steps) : steps;
     }
 
     public static double Int(double value)
